@@ -1,0 +1,68 @@
+Imports System.Convert
+Imports System.IO
+Imports System.Security.AccessControl
+Imports DI = System.Drawing.Imaging
+
+Partial Public Class IxsaTix
+
+    Private Function DeriveLargeMaster22(ByVal SmallMaster As String) As String
+        Dim g As String = SmallMaster
+        Dim FourB As String = "00000000"
+        Dim SNum0 As String = "0000"
+        Dim SL0 As Integer = 0
+        Dim SNum1 As String = "0000"
+        Dim SL1 As Integer = 0
+        Dim SNum2 As String = "0000"
+        Dim SL2 As Integer = 0
+        Dim SNum3 As String = "0000"
+        Dim SL3 As Integer = 0
+        Dim G2 As String = ""
+
+        GetValuesForFinalResults()
+
+        G2 = "000000000000000000000000" 'reset this to 00s each time
+        For i As Integer = 0 To 56 'loops through each of the 57 elements (0 - 56)
+            If i = 0 Then
+                FourB = Mid(g, 1, 8)
+            Else
+                ' Mid gives a short or empty block once g runs out, so inputs under 456 characters
+                ' yield blocks under 8.
+                FourB = Mid(g, (i * 8) + 1, 8)
+            End If
+
+            ' Row i+1 is read, so FinalResults needs rows 1 to 57 and columns 0 to 3; row 0 is
+            ' unused.
+            SL0 = FinalResults(i + 1, 0)
+            ' Only the last four digits survive: 7 gives "0007", 12345 gives "2345".
+            SNum0 = Right("0000" & SL0.ToString, 4)
+
+            SL1 = FinalResults(i + 1, 1)
+            SNum1 = Right("0000" & SL1.ToString, 4)
+
+            SL2 = FinalResults(i + 1, 2)
+            SNum2 = Right("0000" & SL2.ToString, 4)
+
+            SL3 = FinalResults(i + 1, 3)
+            SNum3 = Right("0000" & SL3.ToString, 4)
+
+            ' Each pass adds 24 characters, so a full result is 24 + 57*24 = 1392.
+            G2 = G2 & FourB & SNum0 & SNum1 & SNum2 & SNum3
+        Next
+        Return G2
+    End Function
+
+    Private Function ConvertFileToBase64(ByVal fileName As String) As String
+        Return Convert.ToBase64String(File.ReadAllBytes(fileName))
+    End Function
+
+    Private Function ConvertFileToByte(ByRef MyFileName As String) As Byte()
+        Dim BaseString As String = ""
+        Dim FN = MyFileName
+        Dim Filler As String = ""
+
+        BaseString = ConvertFileToBase64(FN)
+        Dim imageBytes As Byte() = Convert.FromBase64String(BaseString)
+        Return imageBytes
+    End Function
+
+End Class

@@ -1447,11 +1447,11 @@ FoundBottom4:
             mystrValue = ESDataX
             ' A master signature falls through to the end of the Using block and returns MasterES.
             If mSignatureType = "MASTER" Then
-                MasterES = BuildESMasterRecord(mystrValue)
+                MasterES = DeriveLargeMaster22(mystrValue)
             Else
                 loopvar = 5591
                 ' A sample keeps the working string as it is in SampleES; only a master goes
-                ' through BuildESMasterRecord.
+                ' through DeriveLargeMaster22.
                 If mSignatureType = "SAMPLE" Then
                     mAccountNumber = ""
                     SampleES = mystrValue
@@ -1613,770 +1613,8 @@ FoundBottom4:
                     Dim ClipText As String = "MasterES  " & vbNewLine & MasterES & vbNewLine & "SampleES  " & vbNewLine & SampleES
                     My.Computer.Clipboard.Clear()
                     My.Computer.Clipboard.SetText(ClipText)
-                    ' GlobalReturnCode keeps the raw compare score. mPercentMatchUp is given that
-                    ' score and then replaced by the share two lines down.
-                    Dim MatchScore As Integer = CompareTwoSignatures(MasterES, SampleES)
-                    GlobalReturnCode = MatchScore
-                    DoubleCheckValues()
-                    mPercentMatchUp = MatchScore
-                    ' Replaces the CompareTwoSignatures score with Good's share of Good + Bad +
-                    ' Unsure, rounded half to even by CInt. Example: 50, 20 and 10 give 62.5,
-                    ' stored as 62. A total of zero makes this line raise an error, and control
-                    ' goes to errHandler.
-                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                    PrecisionLevel = MyPermanentPrecisionLevel
-                    ' AlphaLow is 3 + 7 × level and BetaHigh is always AlphaLow + 15. They run
-                    ' from 10/25 at level 1 to 73/88 at level 10. Any other level, 0 included,
-                    ' takes Case Else with the level 10 thresholds. Every branch ends in Exit
-                    ' Function.
-                    Select Case PrecisionLevel
-                        Case 10
-                            AlphaLow = 73
-                            BetaHigh = 88
-                            ' Early MATCH needs Good at least Bad + Unsure and Good strictly above
-                            ' BetaHigh, compared as a raw value. Level 10 then returns the share
-                            ' computed above.
-                            If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
-                                mPercentVerbage = "MATCH"
-                                mConfidence = iConfidence.ToString
-                                ' Unsure is left out of this confidence. Example: Good 95, Bad 3,
-                                ' Unsure 2 give Int(96.9) = 96, while the returned score is 95.
-                                AbsoluteConfidence = CInt(Int(GoodPercent * 100 / (GoodPercent + BadPercent)))
-                                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                                AbsolutePercentVerbage = "MATCH"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            ' The remaining tests run in this order and the first that holds
-                            ' decides. Bad ≥ Good gives NO MATCH. Unsure > Good gives UNSURE.
-                            ' Unsure + Bad > Good picks by the larger of Bad and Unsure.
-                            If BadPercent >= GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "NO MATCH"
-                                mConfidence = CStr(mPercentMatchUp)
-                                ' NO MATCH confidence is Bad's share of the total, floored at 10.
-                                ' Example: Good 20, Bad 30, Unsure 10 give a score of 33 and a
-                                ' confidence of 50.
-                                AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                AbsolutePercentVerbage = "NO MATCH"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent + BadPercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                ' A tie between Bad and Unsure falls through to UNSURE.
-                                If BadPercent > UnsurePercent Then
-                                    mPercentVerbage = "NO MATCH"
-                                    mConfidence = CStr(mPercentMatchUp)
-                                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                    AbsolutePercentVerbage = "NO MATCH"
-                                    SubmitSigImage = CStr(mPercentMatchUp)
-                                    Exit Function
-                                End If
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            ' Reached only when Good ≥ Bad + Unsure but Good ≤ BetaHigh. The
-                            ' verdict is banded here and banded again after the show-stopper step,
-                            ' so only the second banding counts. Example: Good 60, Bad 20, Unsure
-                            ' 10 give CInt(66.7) = 67, NO MATCH.
-                            mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            ' GoodShowStoppers is divided by the current total and the result is
-                            ' taken off Good before a new share is banded. Example: 180 over 90
-                            ' gives 2, so Good falls to 58 and the share to CInt(5800 / 88) = 66,
-                            ' still NO MATCH. GoodPercent itself is changed.
-                            Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
-                            GoodPercent = GoodPercent - ShowStopperShare
-                            mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            AbsolutePercentVerbage = mPercentVerbage
-                            ' AbsoluteConfidence is not computed on this path. It keeps the value
-                            ' it had on entry, capped at 100; mConfidence is not set here either.
-                            If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                            SubmitSigImage = CStr(mPercentMatchUp)
-                            Exit Function
-                        ' Levels 9 to 1 share one pattern that differs from level 10. MATCH
-                        ' confidence and the returned score both count Unsure with Good, and the
-                        ' fallback share uses Good + Unsure.
-                        Case 9
-                            AlphaLow = 66
-                            BetaHigh = 81
-                            If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
-                                mPercentVerbage = "MATCH"
-                                mConfidence = iConfidence.ToString
-                                AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                                AbsolutePercentVerbage = "MATCH"
-                                ' A raw sum, not a share of the total. Example: Good 85, Bad 5,
-                                ' Unsure 10 pass the test at level 9 and return "95" with a
-                                ' confidence of 95.
-                                mPercentMatchUp = GoodPercent + UnsurePercent
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If BadPercent >= GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "NO MATCH"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                AbsolutePercentVerbage = "NO MATCH"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent + BadPercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                If BadPercent > UnsurePercent Then
-                                    mPercentVerbage = "NO MATCH"
-                                    mConfidence = CStr(mPercentMatchUp)
-                                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                    AbsolutePercentVerbage = "NO MATCH"
-                                    SubmitSigImage = CStr(mPercentMatchUp)
-                                    Exit Function
-                                End If
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            ' Example: Good 60, Bad 20, Unsure 10 give CInt(7000 / 90) = 78,
-                            ' UNSURE at this level. Level 10 gives 67, NO MATCH, for the same
-                            ' numbers.
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
-                            GoodPercent = GoodPercent - ShowStopperShare
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            AbsolutePercentVerbage = mPercentVerbage
-                            If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                            SubmitSigImage = CStr(mPercentMatchUp)
-                            Exit Function
-                        ' Same steps as level 9; only AlphaLow and BetaHigh differ, so a change to
-                        ' one level has to be repeated in each.
-                        Case 8
-                            AlphaLow = 59
-                            BetaHigh = 74
-                            If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
-                                mPercentVerbage = "MATCH"
-                                mConfidence = iConfidence.ToString
-                                AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                                AbsolutePercentVerbage = "MATCH"
-                                mPercentMatchUp = GoodPercent + UnsurePercent
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If BadPercent >= GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "NO MATCH"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                AbsolutePercentVerbage = "NO MATCH"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent + BadPercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                If BadPercent > UnsurePercent Then
-                                    mPercentVerbage = "NO MATCH"
-                                    mConfidence = CStr(mPercentMatchUp)
-                                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                    AbsolutePercentVerbage = "NO MATCH"
-                                    SubmitSigImage = CStr(mPercentMatchUp)
-                                    Exit Function
-                                End If
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
-                            GoodPercent = GoodPercent - ShowStopperShare
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            AbsolutePercentVerbage = mPercentVerbage
-                            If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                            SubmitSigImage = CStr(mPercentMatchUp)
-                            Exit Function
-                        ' Same steps as level 9 with these thresholds.
-                        Case 7
-                            AlphaLow = 52
-                            BetaHigh = 67
-                            If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
-                                mPercentVerbage = "MATCH"
-                                mConfidence = iConfidence.ToString
-                                AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                                AbsolutePercentVerbage = "MATCH"
-                                mPercentMatchUp = GoodPercent + UnsurePercent
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If BadPercent >= GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "NO MATCH"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                AbsolutePercentVerbage = "NO MATCH"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent + BadPercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                If BadPercent > UnsurePercent Then
-                                    mPercentVerbage = "NO MATCH"
-                                    mConfidence = CStr(mPercentMatchUp)
-                                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                    AbsolutePercentVerbage = "NO MATCH"
-                                    SubmitSigImage = CStr(mPercentMatchUp)
-                                    Exit Function
-                                End If
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
-                            GoodPercent = GoodPercent - ShowStopperShare
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            AbsolutePercentVerbage = mPercentVerbage
-                            If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                            SubmitSigImage = CStr(mPercentMatchUp)
-                            Exit Function
-                        ' Same steps as level 9 with these thresholds.
-                        Case 6
-                            AlphaLow = 45
-                            BetaHigh = 60
-                            If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
-                                mPercentVerbage = "MATCH"
-                                mConfidence = iConfidence.ToString
-                                AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                                AbsolutePercentVerbage = "MATCH"
-                                mPercentMatchUp = GoodPercent + UnsurePercent
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If BadPercent >= GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "NO MATCH"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                AbsolutePercentVerbage = "NO MATCH"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent + BadPercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                If BadPercent > UnsurePercent Then
-                                    mPercentVerbage = "NO MATCH"
-                                    mConfidence = CStr(mPercentMatchUp)
-                                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                    AbsolutePercentVerbage = "NO MATCH"
-                                    SubmitSigImage = CStr(mPercentMatchUp)
-                                    Exit Function
-                                End If
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
-                            GoodPercent = GoodPercent - ShowStopperShare
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            AbsolutePercentVerbage = mPercentVerbage
-                            If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                            SubmitSigImage = CStr(mPercentMatchUp)
-                            Exit Function
-                        ' Same steps as level 9 with these thresholds.
-                        Case 5
-                            AlphaLow = 38
-                            BetaHigh = 53
-                            If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
-                                mPercentVerbage = "MATCH"
-                                mConfidence = iConfidence.ToString
-                                AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                                AbsolutePercentVerbage = "MATCH"
-                                mPercentMatchUp = GoodPercent + UnsurePercent
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If BadPercent >= GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "NO MATCH"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                AbsolutePercentVerbage = "NO MATCH"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent + BadPercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                If BadPercent > UnsurePercent Then
-                                    mPercentVerbage = "NO MATCH"
-                                    mConfidence = CStr(mPercentMatchUp)
-                                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                    AbsolutePercentVerbage = "NO MATCH"
-                                    SubmitSigImage = CStr(mPercentMatchUp)
-                                    Exit Function
-                                End If
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
-                            GoodPercent = GoodPercent - ShowStopperShare
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            AbsolutePercentVerbage = mPercentVerbage
-                            If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                            SubmitSigImage = CStr(mPercentMatchUp)
-                            Exit Function
-                        ' Same steps as level 9 with these thresholds.
-                        Case 4
-                            AlphaLow = 31
-                            BetaHigh = 46
-                            If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
-                                mPercentVerbage = "MATCH"
-                                mConfidence = iConfidence.ToString
-                                AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                                AbsolutePercentVerbage = "MATCH"
-                                mPercentMatchUp = GoodPercent + UnsurePercent
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If BadPercent >= GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "NO MATCH"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                AbsolutePercentVerbage = "NO MATCH"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent + BadPercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                If BadPercent > UnsurePercent Then
-                                    mPercentVerbage = "NO MATCH"
-                                    mConfidence = CStr(mPercentMatchUp)
-                                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                    AbsolutePercentVerbage = "NO MATCH"
-                                    SubmitSigImage = CStr(mPercentMatchUp)
-                                    Exit Function
-                                End If
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
-                            GoodPercent = GoodPercent - ShowStopperShare
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            AbsolutePercentVerbage = mPercentVerbage
-                            If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                            SubmitSigImage = CStr(mPercentMatchUp)
-                            Exit Function
-                        ' Same steps as level 9 with these thresholds.
-                        Case 3
-                            AlphaLow = 24
-                            BetaHigh = 39
-                            If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
-                                mPercentVerbage = "MATCH"
-                                mConfidence = iConfidence.ToString
-                                AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                                AbsolutePercentVerbage = "MATCH"
-                                mPercentMatchUp = GoodPercent + UnsurePercent
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If BadPercent >= GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "NO MATCH"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                AbsolutePercentVerbage = "NO MATCH"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent + BadPercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                If BadPercent > UnsurePercent Then
-                                    mPercentVerbage = "NO MATCH"
-                                    mConfidence = CStr(mPercentMatchUp)
-                                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                    AbsolutePercentVerbage = "NO MATCH"
-                                    SubmitSigImage = CStr(mPercentMatchUp)
-                                    Exit Function
-                                End If
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
-                            GoodPercent = GoodPercent - ShowStopperShare
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            AbsolutePercentVerbage = mPercentVerbage
-                            If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                            SubmitSigImage = CStr(mPercentMatchUp)
-                            Exit Function
-                        ' Same steps as level 9 with these thresholds.
-                        Case 2
-                            AlphaLow = 17
-                            BetaHigh = 32
-                            If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
-                                mPercentVerbage = "MATCH"
-                                mConfidence = iConfidence.ToString
-                                AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                                AbsolutePercentVerbage = "MATCH"
-                                mPercentMatchUp = GoodPercent + UnsurePercent
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If BadPercent >= GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "NO MATCH"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                AbsolutePercentVerbage = "NO MATCH"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent + BadPercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                If BadPercent > UnsurePercent Then
-                                    mPercentVerbage = "NO MATCH"
-                                    mConfidence = CStr(mPercentMatchUp)
-                                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                    AbsolutePercentVerbage = "NO MATCH"
-                                    SubmitSigImage = CStr(mPercentMatchUp)
-                                    Exit Function
-                                End If
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
-                            GoodPercent = GoodPercent - ShowStopperShare
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            AbsolutePercentVerbage = mPercentVerbage
-                            If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                            SubmitSigImage = CStr(mPercentMatchUp)
-                            Exit Function
-                        ' Same steps as level 9 with the lowest thresholds.
-                        Case 1
-                            AlphaLow = 10
-                            BetaHigh = 25
-                            If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
-                                mPercentVerbage = "MATCH"
-                                mConfidence = iConfidence.ToString
-                                AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                                AbsolutePercentVerbage = "MATCH"
-                                mPercentMatchUp = GoodPercent + UnsurePercent
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If BadPercent >= GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "NO MATCH"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                AbsolutePercentVerbage = "NO MATCH"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent + BadPercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                If BadPercent > UnsurePercent Then
-                                    mPercentVerbage = "NO MATCH"
-                                    mConfidence = CStr(mPercentMatchUp)
-                                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                    AbsolutePercentVerbage = "NO MATCH"
-                                    SubmitSigImage = CStr(mPercentMatchUp)
-                                    Exit Function
-                                End If
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
-                            GoodPercent = GoodPercent - ShowStopperShare
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            AbsolutePercentVerbage = mPercentVerbage
-                            If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                            SubmitSigImage = CStr(mPercentMatchUp)
-                            Exit Function
-                        ' Follows level 10 except in the Unsure + Bad > Good branch, where the
-                        ' score counts Good + Unsure.
-                        Case Else
-                            AlphaLow = 73
-                            BetaHigh = 88
-                            If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
-                                mPercentVerbage = "MATCH"
-                                mConfidence = iConfidence.ToString
-                                AbsoluteConfidence = CInt(Int(GoodPercent * 100 / (GoodPercent + BadPercent)))
-                                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                                AbsolutePercentVerbage = "MATCH"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If BadPercent >= GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "NO MATCH"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                AbsolutePercentVerbage = "NO MATCH"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent > GoodPercent Then
-                                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            If UnsurePercent + BadPercent > GoodPercent Then
-                                ' Example: Good 40, Bad 25, Unsure 20 give CInt(70.6) = 71 here
-                                ' and 47 at level 10. Both give NO MATCH, with a confidence of 29.
-                                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                                If BadPercent > UnsurePercent Then
-                                    mPercentVerbage = "NO MATCH"
-                                    mConfidence = CStr(mPercentMatchUp)
-                                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
-                                    AbsolutePercentVerbage = "NO MATCH"
-                                    SubmitSigImage = CStr(mPercentMatchUp)
-                                    Exit Function
-                                End If
-                                mPercentVerbage = "UNSURE"
-                                mConfidence = CStr(mPercentMatchUp)
-                                AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
-                                AbsolutePercentVerbage = "UNSURE"
-                                SubmitSigImage = CStr(mPercentMatchUp)
-                                Exit Function
-                            End If
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
-                            GoodPercent = GoodPercent - ShowStopperShare
-                            mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
-                            If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
-                            If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
-                            If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
-                            AbsolutePercentVerbage = mPercentVerbage
-                            If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
-                            SubmitSigImage = CStr(mPercentMatchUp)
-                            Exit Function
-                    End Select
+                    SubmitSigImage = ScoreSampleAgainstMaster()
+                    Exit Function
                 End If
                 ' Reached when the type is neither MASTER nor SAMPLE. The compare is skipped and
                 ' mPercentMatchUp is returned as it was on entry.
@@ -2395,6 +1633,778 @@ errHandler:
         ' that lands here returns Nothing.
         MsgBox("Line 27117 ERROR encountered for " & SignatureType & " at " & loopvar.ToString & " kk = " & kk.ToString & " was " & ErrorToString(), MsgBoxStyle.OkOnly)
         Err.Clear()
+    End Function
+
+    ''' <summary>
+    ''' Scores SampleES against the master template in MasterES at the precision level set by
+    ''' SetPrecisionLevel and returns the score as text; the verdict is left in mPercentVerbage.
+    ''' SubmitSigImage and CompareSignatures22 both score through here.
+    ''' </summary>
+    Private Function ScoreSampleAgainstMaster() As String
+        ' GlobalReturnCode keeps the raw compare score. mPercentMatchUp is given that
+        ' score and then replaced by the share two lines down.
+        Dim MatchScore As Integer = CompareTwoSignatures(MasterES, SampleES)
+        GlobalReturnCode = MatchScore
+        DoubleCheckValues()
+        mPercentMatchUp = MatchScore
+        ' Replaces the CompareTwoSignatures score with Good's share of Good + Bad +
+        ' Unsure, rounded half to even by CInt. Example: 50, 20 and 10 give 62.5,
+        ' stored as 62. A total of zero makes this line raise an error, which goes back
+        ' to the caller (errHandler in SubmitSigImage).
+        mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+        PrecisionLevel = MyPermanentPrecisionLevel
+        ' AlphaLow is 3 + 7 × level and BetaHigh is always AlphaLow + 15. They run
+        ' from 10/25 at level 1 to 73/88 at level 10. Any other level, 0 included,
+        ' takes Case Else with the level 10 thresholds. Every branch ends in Exit
+        ' Function.
+        Select Case PrecisionLevel
+            Case 10
+                AlphaLow = 73
+                BetaHigh = 88
+                ' Early MATCH needs Good at least Bad + Unsure and Good strictly above
+                ' BetaHigh, compared as a raw value. Level 10 then returns the share
+                ' computed above.
+                If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
+                    mPercentVerbage = "MATCH"
+                    mConfidence = iConfidence.ToString
+                    ' Unsure is left out of this confidence. Example: Good 95, Bad 3,
+                    ' Unsure 2 give Int(96.9) = 96, while the returned score is 95.
+                    AbsoluteConfidence = CInt(Int(GoodPercent * 100 / (GoodPercent + BadPercent)))
+                    If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                    AbsolutePercentVerbage = "MATCH"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                ' The remaining tests run in this order and the first that holds
+                ' decides. Bad ≥ Good gives NO MATCH. Unsure > Good gives UNSURE.
+                ' Unsure + Bad > Good picks by the larger of Bad and Unsure.
+                If BadPercent >= GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "NO MATCH"
+                    mConfidence = CStr(mPercentMatchUp)
+                    ' NO MATCH confidence is Bad's share of the total, floored at 10.
+                    ' Example: Good 20, Bad 30, Unsure 10 give a score of 33 and a
+                    ' confidence of 50.
+                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                    AbsolutePercentVerbage = "NO MATCH"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent + BadPercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    ' A tie between Bad and Unsure falls through to UNSURE.
+                    If BadPercent > UnsurePercent Then
+                        mPercentVerbage = "NO MATCH"
+                        mConfidence = CStr(mPercentMatchUp)
+                        AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                        If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                        AbsolutePercentVerbage = "NO MATCH"
+                        ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                        Exit Function
+                    End If
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                ' Reached only when Good ≥ Bad + Unsure but Good ≤ BetaHigh. The
+                ' verdict is banded here and banded again after the show-stopper step,
+                ' so only the second banding counts. Example: Good 60, Bad 20, Unsure
+                ' 10 give CInt(66.7) = 67, NO MATCH.
+                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                ' GoodShowStoppers is divided by the current total and the result is
+                ' taken off Good before a new share is banded. Example: 180 over 90
+                ' gives 2, so Good falls to 58 and the share to CInt(5800 / 88) = 66,
+                ' still NO MATCH. GoodPercent itself is changed.
+                Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
+                GoodPercent = GoodPercent - ShowStopperShare
+                mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                AbsolutePercentVerbage = mPercentVerbage
+                ' AbsoluteConfidence is not computed on this path. It keeps the value
+                ' it had on entry, capped at 100; mConfidence is not set here either.
+                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                Exit Function
+            ' Levels 9 to 1 share one pattern that differs from level 10. MATCH
+            ' confidence and the returned score both count Unsure with Good, and the
+            ' fallback share uses Good + Unsure.
+            Case 9
+                AlphaLow = 66
+                BetaHigh = 81
+                If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
+                    mPercentVerbage = "MATCH"
+                    mConfidence = iConfidence.ToString
+                    AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                    AbsolutePercentVerbage = "MATCH"
+                    ' A raw sum, not a share of the total. Example: Good 85, Bad 5,
+                    ' Unsure 10 pass the test at level 9 and return "95" with a
+                    ' confidence of 95.
+                    mPercentMatchUp = GoodPercent + UnsurePercent
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If BadPercent >= GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "NO MATCH"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                    AbsolutePercentVerbage = "NO MATCH"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent + BadPercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    If BadPercent > UnsurePercent Then
+                        mPercentVerbage = "NO MATCH"
+                        mConfidence = CStr(mPercentMatchUp)
+                        AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                        If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                        AbsolutePercentVerbage = "NO MATCH"
+                        ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                        Exit Function
+                    End If
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                ' Example: Good 60, Bad 20, Unsure 10 give CInt(7000 / 90) = 78,
+                ' UNSURE at this level. Level 10 gives 67, NO MATCH, for the same
+                ' numbers.
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
+                GoodPercent = GoodPercent - ShowStopperShare
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                AbsolutePercentVerbage = mPercentVerbage
+                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                Exit Function
+            ' Same steps as level 9; only AlphaLow and BetaHigh differ, so a change to
+            ' one level has to be repeated in each.
+            Case 8
+                AlphaLow = 59
+                BetaHigh = 74
+                If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
+                    mPercentVerbage = "MATCH"
+                    mConfidence = iConfidence.ToString
+                    AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                    AbsolutePercentVerbage = "MATCH"
+                    mPercentMatchUp = GoodPercent + UnsurePercent
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If BadPercent >= GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "NO MATCH"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                    AbsolutePercentVerbage = "NO MATCH"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent + BadPercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    If BadPercent > UnsurePercent Then
+                        mPercentVerbage = "NO MATCH"
+                        mConfidence = CStr(mPercentMatchUp)
+                        AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                        If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                        AbsolutePercentVerbage = "NO MATCH"
+                        ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                        Exit Function
+                    End If
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
+                GoodPercent = GoodPercent - ShowStopperShare
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                AbsolutePercentVerbage = mPercentVerbage
+                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                Exit Function
+            ' Same steps as level 9 with these thresholds.
+            Case 7
+                AlphaLow = 52
+                BetaHigh = 67
+                If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
+                    mPercentVerbage = "MATCH"
+                    mConfidence = iConfidence.ToString
+                    AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                    AbsolutePercentVerbage = "MATCH"
+                    mPercentMatchUp = GoodPercent + UnsurePercent
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If BadPercent >= GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "NO MATCH"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                    AbsolutePercentVerbage = "NO MATCH"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent + BadPercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    If BadPercent > UnsurePercent Then
+                        mPercentVerbage = "NO MATCH"
+                        mConfidence = CStr(mPercentMatchUp)
+                        AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                        If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                        AbsolutePercentVerbage = "NO MATCH"
+                        ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                        Exit Function
+                    End If
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
+                GoodPercent = GoodPercent - ShowStopperShare
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                AbsolutePercentVerbage = mPercentVerbage
+                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                Exit Function
+            ' Same steps as level 9 with these thresholds.
+            Case 6
+                AlphaLow = 45
+                BetaHigh = 60
+                If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
+                    mPercentVerbage = "MATCH"
+                    mConfidence = iConfidence.ToString
+                    AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                    AbsolutePercentVerbage = "MATCH"
+                    mPercentMatchUp = GoodPercent + UnsurePercent
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If BadPercent >= GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "NO MATCH"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                    AbsolutePercentVerbage = "NO MATCH"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent + BadPercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    If BadPercent > UnsurePercent Then
+                        mPercentVerbage = "NO MATCH"
+                        mConfidence = CStr(mPercentMatchUp)
+                        AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                        If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                        AbsolutePercentVerbage = "NO MATCH"
+                        ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                        Exit Function
+                    End If
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
+                GoodPercent = GoodPercent - ShowStopperShare
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                AbsolutePercentVerbage = mPercentVerbage
+                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                Exit Function
+            ' Same steps as level 9 with these thresholds.
+            Case 5
+                AlphaLow = 38
+                BetaHigh = 53
+                If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
+                    mPercentVerbage = "MATCH"
+                    mConfidence = iConfidence.ToString
+                    AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                    AbsolutePercentVerbage = "MATCH"
+                    mPercentMatchUp = GoodPercent + UnsurePercent
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If BadPercent >= GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "NO MATCH"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                    AbsolutePercentVerbage = "NO MATCH"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent + BadPercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    If BadPercent > UnsurePercent Then
+                        mPercentVerbage = "NO MATCH"
+                        mConfidence = CStr(mPercentMatchUp)
+                        AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                        If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                        AbsolutePercentVerbage = "NO MATCH"
+                        ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                        Exit Function
+                    End If
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
+                GoodPercent = GoodPercent - ShowStopperShare
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                AbsolutePercentVerbage = mPercentVerbage
+                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                Exit Function
+            ' Same steps as level 9 with these thresholds.
+            Case 4
+                AlphaLow = 31
+                BetaHigh = 46
+                If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
+                    mPercentVerbage = "MATCH"
+                    mConfidence = iConfidence.ToString
+                    AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                    AbsolutePercentVerbage = "MATCH"
+                    mPercentMatchUp = GoodPercent + UnsurePercent
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If BadPercent >= GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "NO MATCH"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                    AbsolutePercentVerbage = "NO MATCH"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent + BadPercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    If BadPercent > UnsurePercent Then
+                        mPercentVerbage = "NO MATCH"
+                        mConfidence = CStr(mPercentMatchUp)
+                        AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                        If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                        AbsolutePercentVerbage = "NO MATCH"
+                        ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                        Exit Function
+                    End If
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
+                GoodPercent = GoodPercent - ShowStopperShare
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                AbsolutePercentVerbage = mPercentVerbage
+                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                Exit Function
+            ' Same steps as level 9 with these thresholds.
+            Case 3
+                AlphaLow = 24
+                BetaHigh = 39
+                If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
+                    mPercentVerbage = "MATCH"
+                    mConfidence = iConfidence.ToString
+                    AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                    AbsolutePercentVerbage = "MATCH"
+                    mPercentMatchUp = GoodPercent + UnsurePercent
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If BadPercent >= GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "NO MATCH"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                    AbsolutePercentVerbage = "NO MATCH"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent + BadPercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    If BadPercent > UnsurePercent Then
+                        mPercentVerbage = "NO MATCH"
+                        mConfidence = CStr(mPercentMatchUp)
+                        AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                        If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                        AbsolutePercentVerbage = "NO MATCH"
+                        ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                        Exit Function
+                    End If
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
+                GoodPercent = GoodPercent - ShowStopperShare
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                AbsolutePercentVerbage = mPercentVerbage
+                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                Exit Function
+            ' Same steps as level 9 with these thresholds.
+            Case 2
+                AlphaLow = 17
+                BetaHigh = 32
+                If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
+                    mPercentVerbage = "MATCH"
+                    mConfidence = iConfidence.ToString
+                    AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                    AbsolutePercentVerbage = "MATCH"
+                    mPercentMatchUp = GoodPercent + UnsurePercent
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If BadPercent >= GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "NO MATCH"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                    AbsolutePercentVerbage = "NO MATCH"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent + BadPercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    If BadPercent > UnsurePercent Then
+                        mPercentVerbage = "NO MATCH"
+                        mConfidence = CStr(mPercentMatchUp)
+                        AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                        If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                        AbsolutePercentVerbage = "NO MATCH"
+                        ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                        Exit Function
+                    End If
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
+                GoodPercent = GoodPercent - ShowStopperShare
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                AbsolutePercentVerbage = mPercentVerbage
+                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                Exit Function
+            ' Same steps as level 9 with the lowest thresholds.
+            Case 1
+                AlphaLow = 10
+                BetaHigh = 25
+                If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
+                    mPercentVerbage = "MATCH"
+                    mConfidence = iConfidence.ToString
+                    AbsoluteConfidence = CInt(Int((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                    AbsolutePercentVerbage = "MATCH"
+                    mPercentMatchUp = GoodPercent + UnsurePercent
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If BadPercent >= GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "NO MATCH"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                    AbsolutePercentVerbage = "NO MATCH"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent + BadPercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    If BadPercent > UnsurePercent Then
+                        mPercentVerbage = "NO MATCH"
+                        mConfidence = CStr(mPercentMatchUp)
+                        AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                        If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                        AbsolutePercentVerbage = "NO MATCH"
+                        ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                        Exit Function
+                    End If
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
+                GoodPercent = GoodPercent - ShowStopperShare
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                AbsolutePercentVerbage = mPercentVerbage
+                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                Exit Function
+            ' Follows level 10 except in the Unsure + Bad > Good branch, where the
+            ' score counts Good + Unsure.
+            Case Else
+                AlphaLow = 73
+                BetaHigh = 88
+                If GoodPercent >= BadPercent + UnsurePercent And GoodPercent > BetaHigh Then
+                    mPercentVerbage = "MATCH"
+                    mConfidence = iConfidence.ToString
+                    AbsoluteConfidence = CInt(Int(GoodPercent * 100 / (GoodPercent + BadPercent)))
+                    If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                    AbsolutePercentVerbage = "MATCH"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If BadPercent >= GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "NO MATCH"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                    AbsolutePercentVerbage = "NO MATCH"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent > GoodPercent Then
+                    mPercentMatchUp = CInt(GoodPercent * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                If UnsurePercent + BadPercent > GoodPercent Then
+                    ' Example: Good 40, Bad 25, Unsure 20 give CInt(70.6) = 71 here
+                    ' and 47 at level 10. Both give NO MATCH, with a confidence of 29.
+                    mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                    If BadPercent > UnsurePercent Then
+                        mPercentVerbage = "NO MATCH"
+                        mConfidence = CStr(mPercentMatchUp)
+                        AbsoluteConfidence = CInt(Int(BadPercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                        If AbsoluteConfidence < 10 Then AbsoluteConfidence = 10
+                        AbsolutePercentVerbage = "NO MATCH"
+                        ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                        Exit Function
+                    End If
+                    mPercentVerbage = "UNSURE"
+                    mConfidence = CStr(mPercentMatchUp)
+                    AbsoluteConfidence = CInt(Int(UnsurePercent * 100 / (GoodPercent + BadPercent + UnsurePercent)))
+                    AbsolutePercentVerbage = "UNSURE"
+                    ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                    Exit Function
+                End If
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                Dim ShowStopperShare As Integer = CInt(GoodShowStoppers / (GoodPercent + BadPercent + UnsurePercent))
+                GoodPercent = GoodPercent - ShowStopperShare
+                mPercentMatchUp = CInt((GoodPercent + UnsurePercent) * 100 / (GoodPercent + BadPercent + UnsurePercent))
+                If mPercentMatchUp <= AlphaLow Then mPercentVerbage = "NO MATCH"
+                If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
+                If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
+                AbsolutePercentVerbage = mPercentVerbage
+                If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
+                ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
+                Exit Function
+        End Select
     End Function
 
 End Class

@@ -5,6 +5,7 @@ Partial Public Class IxsaTix
     ''' </summary>
     Dim iPrecision As Integer
     Dim PrecisionLevel As Integer
+    Dim MyPermanentPrecisionLevel As Integer
     Dim AlphaLow As Integer = 62
     Dim BetaHigh As Integer = 75
     Dim MyRegisID As String = ""

@@ -24,13 +24,19 @@ Public Class MainFormTests
         Return Form
     End Function
 
-    ''' <summary>Leaves the account box, picks the image as Open does, and clicks Store.</summary>
-    Private Sub StoreSample(ByVal Form As frmMain, ByVal Account As String, ByVal Name As String, ByVal ImageFile As String)
+    ''' <summary>Enters the account number, leaves the box, and opens the image with Open.</summary>
+    Private Sub OpenImage(ByVal Form As frmMain, ByVal Account As String, ByVal ImageFile As String)
         Form.txtNumber.Text = Account
         Fire(Form.txtNumber, "OnLostFocus")
+        Form.OpenFileDialog1.InitialDirectory = IO.Path.GetDirectoryName(ImageFile)
+        AnswerOpenDialogWith(ImageFile)
+        Fire(Form.cmdOpen, "OnClick")
+    End Sub
+
+    ''' <summary>Opens the image for the account, enters the name when one is given, and clicks Store.</summary>
+    Private Sub StoreSample(ByVal Form As frmMain, ByVal Account As String, ByVal Name As String, ByVal ImageFile As String)
+        OpenImage(Form, Account, ImageFile)
         If Name <> "" Then Form.txtMyName.Text = Name
-        FileNameInUse = ImageFile
-        LastSignerNumber = CLng(Lookup(Form, "GetLastSigNumber", Form.txtNumber.Text))
         Fire(Form.cmdStore, "OnClick")
     End Sub
 
@@ -42,6 +48,20 @@ Public Class MainFormTests
         Assert.Equal(Recognition.GetSerialNumber(), Form.lblDerivedSerialNumber.Text)
         Assert.True(Form.Panel1.Visible)
         Assert.Equal("Database Count = 0", Form.lblDatabaseRecords.Text)
+    End Sub
+
+    <Fact>
+    Public Sub OpenShowsTheImageAndTheAccountsSampleCount()
+        Dim Form As frmMain = OpenMainForm()
+        Dim ImageA As String = DrawSignature(SignatureA)
+        OpenImage(Form, "5551234", ImageA)
+        Assert.NotNull(Form.PictureBox1.Image)
+        Assert.Equal("Number Sig Samples = 0", Form.lblNumberSigSamples.Text)
+        Assert.False(Form.cmdCompare.Visible)
+        Fire(Form.cmdStore, "OnClick")
+        OpenImage(Form, "5551234", ImageA)
+        Assert.Equal("Number Sig Samples = 1", Form.lblNumberSigSamples.Text)
+        Assert.True(Form.cmdCompare.Visible)
     End Sub
 
     <Fact>
@@ -75,16 +95,13 @@ Public Class MainFormTests
         StoreSample(Form, "5551234", "Ann Smith", ImageA)
         StoreSample(Form, "5551234", "", DrawSignature(SignatureA2))
         StoreSample(Form, "777", "Bob Jones", DrawSignature(SignatureB))
-        Form.txtNumber.Text = "5551234"
-        Fire(Form.txtNumber, "OnLostFocus")
-
-        FileNameInUse = ImageA
+        OpenImage(Form, "5551234", ImageA)
         Fire(Form.cmdCompare, "OnClick")
         Assert.Equal(2, Form.lbScores.Items.Count)
         Assert.EndsWith("Based on 2 Samples, The Liklihood" & vbCrLf & "This Signature Is Genuine " & vbCrLf &
                         "With An  Accuracy = Slightly High Is 100 %", Form.lblScoreResults.Text)
 
-        FileNameInUse = DrawSignature(SignatureB)
+        OpenImage(Form, "5551234", DrawSignature(SignatureB))
         Fire(Form.cmdCompare, "OnClick")
         Dim Best As Integer = Form.lbScores.Items.Cast(Of String)().Max(Function(Score) CInt(Val(Score)))
         Assert.InRange(Best, 0, 80)

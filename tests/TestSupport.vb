@@ -20,8 +20,17 @@ Friend Module TestSupport
         New Point() {New Point(20, 50), New Point(80, 45), New Point(150, 55), New Point(210, 50)},
         New Point() {New Point(300, 90), New Point(330, 30), New Point(360, 90), New Point(300, 90)}}
 
+    ''' <summary>A new folder for this run's images, so that the Open dialog lists only a few files.</summary>
+    Private ReadOnly ImageFolder As String = NewFolder()
+
+    Private Function NewFolder() As String
+        Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Folder)
+        Return Folder
+    End Function
+
     Friend Function DrawSignature(ByVal Strokes As Point()()) As String
-        Dim FileName As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".png")
+        Dim FileName As String = IO.Path.Combine(ImageFolder, Guid.NewGuid().ToString("N") & ".png")
         Using Image As New Bitmap(400, 100)
             Using Canvas As Graphics = Graphics.FromImage(Image)
                 Canvas.Clear(Color.White)
@@ -38,15 +47,43 @@ Friend Module TestSupport
 
     ''' <summary>Makes a new empty folder the working folder, where the program keeps its database.</summary>
     Friend Sub UseNewWorkingFolder()
-        Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(Folder)
-        Environment.CurrentDirectory = Folder
+        Environment.CurrentDirectory = NewFolder()
     End Sub
 
     ''' <summary>Raises a control's event (OnClick, OnScroll, OnLostFocus) as a user's action would.</summary>
     Friend Sub Fire(ByVal Target As Control, ByVal EventMethod As String)
         Target.GetType().GetMethod(EventMethod, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(EventArgs)}, Nothing).Invoke(Target, {EventArgs.Empty})
     End Sub
+
+    ''' <summary>
+    ''' Types the file name into the next Open dialog and presses its Open button, as a user would,
+    ''' one tick after the dialog has come up.
+    ''' </summary>
+    Friend Sub AnswerOpenDialogWith(ByVal ImageFile As String)
+        Dim Answer As New Timer With {.Interval = 250}
+        Dim SeenDialog As Form = Nothing
+        AddHandler Answer.Tick,
+            Sub()
+                If SeenDialog Is Nothing Then
+                    SeenDialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(Opened) Opened.Text = "Open" AndAlso Opened.Visible)
+                    Return
+                End If
+                Answer.Stop()
+                Dim DialogControls As List(Of Control) = AllControls(SeenDialog)
+                DialogControls.OfType(Of ComboBox)().First(Function(Box) Box.GetType() Is GetType(ComboBox) AndAlso Box.DropDownStyle = ComboBoxStyle.DropDown).Text = ImageFile
+                DialogControls.OfType(Of Button)().First(Function(Pressed) Pressed.Text = "Open").PerformClick()
+            End Sub
+        Answer.Start()
+    End Sub
+
+    Private Function AllControls(ByVal Parent As Control) As List(Of Control)
+        Dim Found As New List(Of Control)
+        For Each Child As Control In Parent.Controls
+            Found.Add(Child)
+            Found.AddRange(AllControls(Child))
+        Next
+        Return Found
+    End Function
 
     ''' <summary>Calls one of frmMain's own lookups, as cmdOpen and cmdCompare do.</summary>
     Friend Function Lookup(ByVal Form As frmMain, ByVal Name As String, ParamArray Arguments As Object()) As Object

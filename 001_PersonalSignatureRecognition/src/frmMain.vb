@@ -231,6 +231,9 @@ Public Class frmMain
     Private Sub cmdEnd_Click(sender As Object, e As EventArgs) Handles cmdEnd.Click
         End
     End Sub
+    Private Sub cmdExit_Click(sender As Object, e As EventArgs) Handles cmdExit.Click
+        End
+    End Sub
     ''' <summary>
     ''' Ignores AccountNumber and reads the file last picked in cmdOpen.
     ''' </summary>

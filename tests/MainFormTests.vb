@@ -110,7 +110,7 @@ Public Class MainFormTests
 
     <Fact>
     Public Sub TheAccuracySliderIsSavedAndRestoredAtTheNextStart()
-        Global.PersonalSignatureRecognition.My.MySettings.Default.MyAccuracy = 0
+        Global.PersonalSignatureRecognition.My.MySettings.Default.Reset()
         Dim Form As frmMain = OpenMainForm()
         Assert.Equal(7, Form.tbAccuracy.Value)
         Form.tbAccuracy.Value = 3

@@ -29,16 +29,27 @@ Friend Module TestSupport
         Return Folder
     End Function
 
-    Friend Function DrawSignature(ByVal Strokes As Point()()) As String
+    ''' <summary>
+    ''' Draws the strokes in black ink of the given width. Each stroke can begin with a solid bar of
+    ''' BarWidth pixels, the image's full height, and an orange guide line can run under the
+    ''' signature, as on a printed form.
+    ''' </summary>
+    Friend Function DrawSignature(ByVal Strokes As Point()(), Optional ByVal PenWidth As Integer = 3, Optional ByVal BarWidth As Integer = 0, Optional ByVal GuideLine As Boolean = False) As String
         Dim FileName As String = IO.Path.Combine(ImageFolder, Guid.NewGuid().ToString("N") & ".png")
         Using Image As New Bitmap(400, 100)
             Using Canvas As Graphics = Graphics.FromImage(Image)
                 Canvas.Clear(Color.White)
-                Using Ink As New Pen(Color.Black, 3)
+                Using Ink As New Pen(Color.Black, PenWidth)
                     For Each Stroke As Point() In Strokes
                         Canvas.DrawLines(Ink, Stroke)
+                        If BarWidth > 0 Then Canvas.FillRectangle(Brushes.Black, Stroke(0).X, 0, BarWidth, 100)
                     Next
                 End Using
+                If GuideLine Then
+                    Using Guide As New Pen(Color.Orange, 6)
+                        Canvas.DrawLine(Guide, 0, 80, 400, 80)
+                    End Using
+                End If
             End Using
             Image.Save(FileName, Imaging.ImageFormat.Png)
         End Using

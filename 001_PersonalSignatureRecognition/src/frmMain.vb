@@ -24,6 +24,7 @@ Public Class frmMain
         ' FileNameInUse stay, so later Store and Compare still use the earlier file.
         If myOpenResult = (Windows.Forms.DialogResult.Cancel) = True Then
         Else
+            PictureBox1.Image?.Dispose()
             PictureBox1.Image = Image.FromFile(OpenFileDialog1.FileName)
             FileNameInUse = OpenFileDialog1.FileName
         End If
@@ -193,9 +194,8 @@ Public Class frmMain
         lblDatabaseRecords.Refresh()
 
 
-        ' VB compares Nothing against the stored number as 0, so a saved accuracy of 0 also resets
-        ' to 7 here.
-        If My.Settings("MyAccuracy") = Nothing Then
+        ' With no saved accuracy the setting's default, 7, is read.
+        If My.Settings("MyAccuracy") Is Nothing Then
             My.Settings("MyAccuracy") = 7
             My.Settings.Save()
         End If

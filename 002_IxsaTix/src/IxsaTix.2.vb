@@ -25,23 +25,19 @@ Partial Public Class IxsaTix
         y = System.Math.Abs(Val(DFArray( 21))- Val(DFArray( 16)))
         x = System.Math.Abs(Val(DFArray( 22))- Val(DFArray( 17)))
         ' Double division of the two Integer deltas. For example, slots 21/16 = 50/30 and 22/17 =
-        ' 40/30 give y = 20, x = 10 and m = 0.5. When y is 0 the result is Infinity or NaN; no
-        ' exception is thrown.
+        ' 40/30 give y = 20, x = 10 and m = 0.5.
         m = x / y
         Dim num As Double = 0
         Dim ans As Double
         Dim pl As Integer = 1
-        ' Math.Tan reads its argument as radians.
-        num = System.Math.Tan(m)
+        ' The arctangent of x over y in radians: 90 degrees when y is 0, and 0 when both are 0.
+        num = System.Math.Atan2(x, y)
         ans = num * 57.29564553093965
 
         ' The first segment is computed only when the count is exactly 1 and slot 21 is positive.
         If Val(DFArray( 2))= 1 And Val(DFArray( 21))> 0 Then
     'Get BK1 Slant AngleSub 
             If Val(DFArray( 21))- Val(DFArray( 16))<= 0 Then
-                ' The 720 is added before the 270 or 180, so this branch yields values above 720.
-                ' For example, 20 becomes 740, then 1010.
-                ans = ans + 720
                 If Val(DFArray( 22))- Val(DFArray( 17))<= 0 Then
                     ans = 270 + ans
                 Else
@@ -65,18 +61,16 @@ Partial Public Class IxsaTix
             y = System.Math.Abs(Val(DFArray( 31))- Val(DFArray( 26)))
             x = System.Math.Abs(Val(DFArray( 32))- Val(DFArray( 27)))
             m = x / y
-            num = System.Math.Tan(m)
+            num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
-            ' This block splits quadrants on a threshold of 15 rather than on the sign the later
-            ' blocks use.
-            If System.Math.Abs(Val(DFArray( 31))- Val(DFArray( 26)))< 15 Then
+            If Val(DFArray( 31))- Val(DFArray( 26))< 0 Then
                 If Val(DFArray( 32))- Val(DFArray( 27))< 0 Then
                     ans = 270 + ans
                 Else
                     ans = 180 + ans
                 End if
             Else
-                If Val(DFArray( 32))- Val(DFArray( 27))< 15 Then
+                If Val(DFArray( 32))- Val(DFArray( 27))< 0 Then
                     ans = 90 + ans
                 Else
                     ans = ans  
@@ -94,7 +88,7 @@ Partial Public Class IxsaTix
             y = System.Math.Abs(Val(DFArray( 88)))
             x = System.Math.Abs(Val(DFArray( 83)))
             m = x / y
-            num = System.Math.Tan(m)
+            num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
             If Val(DFArray( 41))- Val(DFArray( 36))< 0 Then
                 If Val(DFArray( 42))- Val(DFArray( 37))< 0 Then
@@ -118,7 +112,7 @@ Partial Public Class IxsaTix
             y = System.Math.Abs(Val(DFArray( 51))- Val(DFArray( 46)))
             x = System.Math.Abs(Val(DFArray( 52))- Val(DFArray( 47)))
             m = x / y
-            num = System.Math.Tan(m)
+            num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
             If Val(DFArray( 51))- Val(DFArray( 46))< 0 Then
                 If Val(DFArray( 52))- Val(DFArray( 47))< 0 Then
@@ -142,7 +136,7 @@ Partial Public Class IxsaTix
             y = System.Math.Abs(Val(DFArray( 61))- Val(DFArray( 56)))
             x = System.Math.Abs(Val(DFArray( 62))- Val(DFArray( 57)))
             m = x / y
-            num = System.Math.Tan(m)
+            num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
             If Val(DFArray( 61))- Val(DFArray( 56))< 0 Then
                 If Val(DFArray( 62))- Val(DFArray( 57))< 0 Then
@@ -194,13 +188,12 @@ Normalize:
         Dim num As Double = 0
         Dim ans As Double
         Dim pl As Integer = 1
-        num = System.Math.Tan(m)
+        num = System.Math.Atan2(x, y)
         ans = num * 57.29564553093965
 
         If Val(DFArray( 2))= 1 And Val(DFArray( 21))> 0 Then
     'Get BK1 Slant AngleSub 
             If Val(DFArray( 21))- Val(DFArray( 16))<= 0 Then
-                ans = ans + 720
                 If Val(DFArray( 22))- Val(DFArray( 17))<= 0 Then
                     ans = 270 + ans
                 Else
@@ -219,16 +212,16 @@ Normalize:
             y = System.Math.Abs(Val(DFArray( 31))- Val(DFArray( 26)))
             x = System.Math.Abs(Val(DFArray( 32))- Val(DFArray( 27)))
             m = x / y
-            num = System.Math.Tan(m)
+            num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
-            If System.Math.Abs(Val(DFArray( 31))- Val(DFArray( 26)))< 15 Then
+            If Val(DFArray( 31))- Val(DFArray( 26))< 0 Then
                 If Val(DFArray( 32))- Val(DFArray( 27))< 0 Then
                     ans = 270 + ans
                 Else
                     ans = 180 + ans
                 End if
             Else
-                If Val(DFArray( 32))- Val(DFArray( 27))< 15 Then
+                If Val(DFArray( 32))- Val(DFArray( 27))< 0 Then
                     ans = 90 + ans
                 Else
                     ans = ans  
@@ -243,7 +236,7 @@ Normalize:
             y = System.Math.Abs(Val(DFArray( 88)))
             x = System.Math.Abs(Val(DFArray( 83)))
             m = x / y
-            num = System.Math.Tan(m)
+            num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
             If Val(DFArray( 41))- Val(DFArray( 36))< 0 Then
                 If Val(DFArray( 42))- Val(DFArray( 37))< 0 Then
@@ -267,7 +260,7 @@ Normalize:
             y = System.Math.Abs(Val(DFArray( 51))- Val(DFArray( 46)))
             x = System.Math.Abs(Val(DFArray( 52))- Val(DFArray( 47)))
             m = x / y
-            num = System.Math.Tan(m)
+            num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
             If Val(DFArray( 51))- Val(DFArray( 46))< 0 Then
                 If Val(DFArray( 52))- Val(DFArray( 47))< 0 Then
@@ -291,7 +284,7 @@ Normalize:
             y = System.Math.Abs(Val(DFArray( 61))- Val(DFArray( 56)))
             x = System.Math.Abs(Val(DFArray( 62))- Val(DFArray( 57)))
             m = x / y
-            num = System.Math.Tan(m)
+            num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
             If Val(DFArray( 61))- Val(DFArray( 56))< 0 Then
                 If Val(DFArray( 62))- Val(DFArray( 57))< 0 Then

@@ -254,7 +254,6 @@ Partial Public Class IxsaTix
                 Left1 = 255
             End If
             For J = Left1 To Right1
-                BitCount = 0
                 For I = Top1 To Bottom1 Step -1
                     If DArray(I, J) = 1 Then
                         BitCount = BitCount + 1
@@ -266,8 +265,8 @@ Partial Public Class IxsaTix
             If BitCount > CharacterThreshold Then
                 DecimalString = DecimalString + "1"
             End If
-            ' BitCount must be reset between zones, because zones 2 to 10 accumulate across all
-            ' their columns.
+            ' BitCount must be reset between zones, because each zone accumulates across all its
+            ' columns.
             BitCount = 0
             StepCode = 54
 

@@ -5,9 +5,9 @@ Imports System.Drawing
 Partial Public Class IxsaTix
     ''' <summary>
     ''' Returns the 456-character record, or Nothing after an error, which is shown in a message
-    ''' box. Before any image work it sets SignatureType to "SAMPLE" and Authorized to True, and it
-    ''' replaces the clipboard text. It fills the class-level DArray, ColsMap, RowsMap, Rowsmap1,
-    ''' RowsMap2 and FeatureArray, which two calls on the same instance share.
+    ''' box. Before any image work it sets SignatureType to "SAMPLE" and Authorized to True. It
+    ''' fills the class-level DArray, ColsMap, RowsMap, Rowsmap1, RowsMap2 and FeatureArray, which
+    ''' two calls on the same instance share.
     ''' </summary>
     Public Function GetESString(MyFileName As String) As String
         '------------------------------------------------------------------------------------------
@@ -58,6 +58,7 @@ Partial Public Class IxsaTix
             ' pixel wider and taller than the bitmap, and that extra pixel is clipped.
             oGraphic.DrawImage(oBmp, 0, 0, pBmp.Width + 1, pBmp.Height + 1)   ' Place the old image in the new framework
             LineNumber = 5
+            oImage.Dispose()
             oImage = pBmp                                   ' Point the oImage to the new bitmap that has a consistent height and width.
             LineNumber = 6
             Dim MyString As String = ""
@@ -70,6 +71,9 @@ Partial Public Class IxsaTix
             Dim TimerABitmap As New Bitmap(oImage)              ' Used for orange line removal code
             LineNumber = 100
             oGraphic.DrawImage(TimerABitmap, 0, 0, pBmp.Width + 1, pBmp.Height + 1)   ' Put image into temp bitmap
+            oGraphic.Dispose()
+            oBmp.Dispose()
+            TimerABitmap.Dispose()
             TimerABitmap = pBmp
             LineNumber = 300
             Dim PixelY, PixelX As Integer
@@ -95,6 +99,9 @@ Partial Public Class IxsaTix
             Dim PTR As Integer = 0                             ' Used with start record to denote 'XXX' pointers in a given column if 2 or more
             Dim InterStroke As Integer = 0
             Dim TotalDots As Integer = 0
+            ' DArray is cleared first, so nothing from an earlier image stays in cells that this
+            ' pass does not write.
+            Array.Clear(DArray, 0, DArray.Length)
             ' First pass: marks each pixel of the 256×64 image in DArray (1 ink, 0 white). It also
             ' builds an x/. text picture with a line break every 256 recorded characters; that
             ' picture is replaced later and never reaches the record.
@@ -108,7 +115,7 @@ Partial Public Class IxsaTix
                     tagb = Abs(tagcolor.B - 255)
                     ' Each channel's shortfall from 255 is compared. A pixel with one strictly
                     ' brightest channel is treated as coloured marking and recorded as neither ink
-                    ' nor white, and DArray is not written for it. Only pixels without a strictly
+                    ' nor white, and its DArray cell stays clear. Only pixels without a strictly
                     ' brightest channel reach the ink/white test. Any shortfall then makes ink, so
                     ' (200,200,200) and (255,255,0) count as ink, and only (255,255,255) counts as
                     ' white.
@@ -123,7 +130,7 @@ Partial Public Class IxsaTix
                             Else
                                 If tagr <> 0 Or tagb <> 0 Or tagg <> 0 Then
                                     ' Ink in row 0 or column 0 is skipped, so those DArray cells
-                                    ' are not written on this pass.
+                                    ' stay clear.
                                     If PixelX > 0 Then
                                         If PixelY > 0 Then
                                             LineNumber = 401
@@ -154,6 +161,7 @@ Partial Public Class IxsaTix
                 Next PixelX
                 LineNumber = 405
             Next PixelY
+            pBmp.Dispose()
             ' A pixel is cleared only when its left and right neighbours in the same row are both
             ' blank, so a one-pixel-wide vertical line disappears completely. Clearing in place
             ' does not disturb the left-to-right scan, because a pixel is cleared only when its
@@ -384,12 +392,12 @@ Partial Public Class IxsaTix
                     End If
                 End If
             Next
-            ' The three tests run in order and the last one that holds wins. The S2 end is
-            ' searched only past the S2 start, so "2" is set whenever an S2 end was found. "3" can
-            ' survive only when no S2 end was found. "1" overrides both when the last ink column
-            ' is fewer than 3 columns past the S1 end. If no test holds, the field stays "0".
-            If Int(FeatureArray(16)) < Int(FeatureArray(50)) Then FeatureArray(39) = "3" : Ending3 = "Next4"
+            ' The three tests run in order and the last one that holds wins. "2" is set whenever an
+            ' S2 end was found past the S2 start, and "3" overrides it when ink lies past the S2
+            ' end. "1" overrides both when the last ink column is fewer than 3 columns past the S1
+            ' end. If no test holds, the field stays "0".
             If Int(FeatureArray(16)) > Int(FeatureArray(15)) Then FeatureArray(39) = "2" : Ending3 = "Next 5"
+            If Int(FeatureArray(16)) < Int(FeatureArray(50)) Then FeatureArray(39) = "3" : Ending3 = "Next4"
             If Int(FeatureArray(50)) - Int(FeatureArray(14)) < 3 Then FeatureArray(39) = "1" : Ending3 = "Next 6"
             LineNumber = 441
             Dim NewS1 As String
@@ -853,6 +861,7 @@ Partial Public Class IxsaTix
             DotS1S2 = 0
             DotCount = Int(FeatureArray(4))
             DotS1S2 = Int(FeatureArray(7))          ' S1 height from before
+            If DotS1S2 < 1 Then DotS1S2 = 1
             ' S1 end per hundred rows of S1 height. Example: 60 * 100 / 38 = 157.89, floored to
             ' 157.
             FeatureArray(29) = (Int((DotCount * 100) / DotS1S2)).ToString
@@ -1092,9 +1101,9 @@ Partial Public Class IxsaTix
             Next YY
 
             DotCount = SlantFactor7 - SlantFactor8
-            ' If the saved column equals the S2 start, the base is zero and the quotient cannot be
-            ' converted to Integer, so the error goes to CatchError.
+            ' If the saved column equals the S2 start, the base is taken as 1.
             ColDivisor = Math.Abs(SlantFactor6 - ColDivisor)        ' Get the base of the small rectangle here
+            If ColDivisor < 1 Then ColDivisor = 1
 
             ' Rise between the first ink row near the S2 start and the first ink row at the saved
             ' column, per thousand columns of run. Example: rows 20 and 14 over a base of 40 give
@@ -1283,6 +1292,7 @@ Partial Public Class IxsaTix
             FeatureArray(55) = Int((ColDivisor + ColDivisor2) / 2).ToString      ' Average height
             ColDivisor = Int(Val(FeatureArray(20))) - Int(Val(FeatureArray(19)))
             ColDivisor2 = Int(Val(FeatureArray(9)))
+            If ColDivisor2 < 1 Then ColDivisor2 = 1
             ' S1 height per hundred of the average height. Example: 38 * 100 / 39 gives 97.
             FeatureArray(35) = Int((ColDivisor * 100) / ColDivisor2).ToString    ' FLHR
             FeatureArray(53) = TopProtrusion.ToString
@@ -1395,7 +1405,7 @@ Partial Public Class IxsaTix
                 Next XX
                 If BottomX2 > 0 Then Exit For
             Next YY
-            If TopX2 > 0 Then
+            If BottomX2 > 0 Then
                 ColDivisor2 = BottomX2 - BottomX1
             Else
                 ColDivisor2 = 1
@@ -1476,12 +1486,6 @@ Partial Public Class IxsaTix
                 "Number Of Horizontal Voids = " & FeatureArray(56) & vbCrLf
             frst = frst & "S1 Inter Bottom = " & FeatureArray(24) & vbCrLf & "S2 Inter Bottom = " & FeatureArray(25) & vbCrLf & _
                 "S1 Character Class = " & FeatureArray(23) & vbCrLf & "S2 Character Class = " & FeatureArray(26) & vbCrLf
-            ' The clipboard calls run before the record is assigned to the return value. If they
-            ' raise an error, for example when the clipboard is used from a thread that is not
-            ' single-threaded apartment, control goes to CatchError and the caller gets Nothing
-            ' instead of the record.
-            My.Computer.Clipboard.Clear()
-            My.Computer.Clipboard.SetText(frst)
             GetESString = MyString
         End Using
         Exit Function

@@ -26,7 +26,6 @@ Partial Public Class IxsaTix
                 If BArray(II, jj) = 1 Then
                     DotsMap(jj, II) = "1"
                     DotsMapString = DotsMapString & DotsMap(jj, II)
-                    MsgBox("Line 27622 DotsMapString at jj = " & jj.ToString() & " II = " & II.ToString() & vbCrLf & DotsMapString)
                     BlackDotCount += 1
                 Else
                     DotsMap(jj, II) = "0"
@@ -66,7 +65,8 @@ Partial Public Class IxsaTix
 
         Dim MasterSigVolume As Integer = Val(FeatureArray(3))
         Dim SampleVolume As Integer
-        Dim MasterVolume As Integer
+        ' Kept from the MASTER call, so that a later SAMPLE is weighed against it.
+        Static MasterVolume As Integer
 
         Dim SampleVSMasterPercent As Integer
         Dim MasterVSSamplePercent As Integer
@@ -96,12 +96,14 @@ Partial Public Class IxsaTix
         If Seg2Start = 0 Then
             ' CInt rounds halves to even, so a Seg1Stop of 101 gives 50.5, then 50, and segment 2
             ' starts at 51. The split halves Seg1Stop itself, not the span from Seg1Start, and
-            ' Seg2Stop is left as it was.
+            ' segment 2 ends where segment 1 ended.
+            Seg2Stop = Seg1Stop
             Seg1Stop = CInt(Seg1Stop / 2)
             Seg2Start = Seg1Stop + 1
             NumberSegments = 2
             FeatureArray(14) = Seg1Stop.ToString()
             FeatureArray(15) = Seg2Start.ToString()
+            FeatureArray(16) = Seg2Stop.ToString()
             FeatureArray(39) = NumberSegments.ToString()
         End If
 

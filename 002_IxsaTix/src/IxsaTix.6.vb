@@ -63,6 +63,7 @@ Partial Public Class IxsaTix
             ' and column fall outside and are clipped.
             gOut.DrawImage(bmp, 0, 0, bmpOut.Width + 1, bmpOut.Height + 1)
             loopvar = 5
+            img.Dispose()
             img = DirectCast(bmpOut, Image)
             loopvar = 6
             Dim zz As String = ""
@@ -76,6 +77,9 @@ Partial Public Class IxsaTix
             loopvar = 100
             gOut.DrawImage(bmpOut2, 0, 0, bmpOut.Width + 1, bmpOut.Height + 1)
             ' From here bmpOut2 is the same bitmap as bmpOut, not the copy made above.
+            gOut.Dispose()
+            bmp.Dispose()
+            bmpOut2.Dispose()
             bmpOut2 = bmpOut
             loopvar = 300
             Dim WidthCtr As Integer
@@ -105,6 +109,9 @@ Partial Public Class IxsaTix
             Dim CountPixelsSearched As Integer = 0
             Dim CountPixelsNotBackground As Integer = 0
             Dim CountTotalPixels As Integer = 0
+            ' DArray is cleared first, so nothing from an earlier image stays in cells that the
+            ' loop below does not write.
+            Array.Clear(DArray, 0, DArray.Length)
             ' GetPixel takes x then y, so HeightCtr is the column (0 to 255) and WidthCtr is the
             ' row (0 to 63). DArray is indexed row first.
             For WidthCtr = 0 To 63 '64 is correct dimension
@@ -119,8 +126,8 @@ Partial Public Class IxsaTix
                     btn = Math.Abs(cc.B - 255)
 
                     ' Each channel is scored by its distance from 255. A pixel with one channel
-                    ' strictly closest to white goes to a tint branch, and DArray is neither
-                    ' marked nor cleared for it. For example (255,250,250) takes the red branch. A
+                    ' strictly closest to white goes to a tint branch, and its DArray cell stays
+                    ' clear. For example (255,250,250) takes the red branch. A
                     ' pure blue stroke (0,0,255) takes the blue branch, so it never becomes a dot.
                     If rtn < gtn AndAlso rtn < btn Then
                         cc = Color.Red
@@ -158,6 +165,7 @@ Partial Public Class IxsaTix
                 Next HeightCtr
                 loopvar = 405
             Next WidthCtr
+            bmpOut.Dispose()
 
             '   Now Remove Horizontal stray dots by eliminating each single dot that does not have a dot above or below it.
             For j = 3 To 255
@@ -381,16 +389,16 @@ Partial Public Class IxsaTix
                 End If
             Next kk
 
-            ' These three tests run in order and the later one wins: "1" overrides "2", which
-            ' overrides "3". Example: 14 = 40, 15 = 45, 16 = 120 and 50 = 200 first give "3", then
-            ' "2" because 120 > 45.
-            If Int(FeatureArray(16)) < Int(FeatureArray(50)) Then
-                FeatureArray(39) = "3"
-                mySecondSegIndicator = "Next4"
-            End If
+            ' These three tests run in order and the later one wins: "1" overrides "3", which
+            ' overrides "2". Example: 14 = 40, 15 = 45, 16 = 120 and 50 = 200 first give "2"
+            ' because 120 > 45, then "3" because ink lies past column 120.
             If Int(FeatureArray(16)) > Int(FeatureArray(15)) Then
                 FeatureArray(39) = "2"
                 mySecondSegIndicator = "Next 5"
+            End If
+            If Int(FeatureArray(16)) < Int(FeatureArray(50)) Then
+                FeatureArray(39) = "3"
+                mySecondSegIndicator = "Next4"
             End If
             ' When the last inked column is within two columns of segment 1's end, the signature
             ' counts as one segment. Example: 14 = 180 and 50 = 181 give "1". An empty grid, with
@@ -876,6 +884,7 @@ HiLoSubExit1:
             S3Column = 0
             S3Start = Int(FeatureArray(4))
             S3Column = Int(FeatureArray(7))
+            If S3Column < 1 Then S3Column = 1
             ' Length-to-height ratio as a percent. Example: 41 columns by 30 rows give Int(136.67)
             ' = 136.
             FeatureArray(29) = Int(S3Start * 100 / S3Column).ToString
@@ -1149,7 +1158,7 @@ LoopExit9:
             TotalSoFar = 0
             For i = 1 To 64
                 For j = S3Start To 256
-                    If ThumbPrintArray(i, j) > 0 Then TotalSoFar2 = TotalSoFar2 + 1
+                    If ThumbPrintArray(i, j) > 0 Then TotalSoFar = TotalSoFar + 1
                     If TotalSoFar > 191 Then
                         LeftMostPoint2 = j
                         GoTo LoopExit10
@@ -1310,6 +1319,7 @@ FoundCenter:
             FeatureArray(55) = Int((S3Start + S3Column) / 2).ToString
             S3Start = CInt(Int(Val(FeatureArray(20))) - Int(Val(FeatureArray(19))))
             S3Column = CInt(Int(Val(FeatureArray(9))))
+            If S3Column < 1 Then S3Column = 1
             ' Example: a height of 30 over FeatureArray(9) = 27 gives Int(111.1) = 111.
             FeatureArray(35) = Int(S3Start * 100 / S3Column).ToString
             FeatureArray(53) = FirstTopCol.ToString
@@ -1587,6 +1597,8 @@ FoundBottom4:
                                             AdjustedPercent = CStr(0)
                                         End If
                                     End If
+                                Else
+                                    AdjustedPercent = CStr(0)
                                 End If
                                 ' SavedUserID is used on every line, and an empty one gets a fixed
                                 ' eight-character default.
@@ -1607,12 +1619,6 @@ FoundBottom4:
                         End If
                     End If
                     loopvar = 6060
-                    ' Replaces the clipboard text with both records on every compare.
-                    ' My.Computer.Clipboard needs an STA thread; on other threads the call throws
-                    ' and control goes to errHandler.
-                    Dim ClipText As String = "MasterES  " & vbNewLine & MasterES & vbNewLine & "SampleES  " & vbNewLine & SampleES
-                    My.Computer.Clipboard.Clear()
-                    My.Computer.Clipboard.SetText(ClipText)
                     SubmitSigImage = ScoreSampleAgainstMaster()
                     Exit Function
                 End If
@@ -1738,8 +1744,9 @@ errHandler:
                 If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
                 If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
                 AbsolutePercentVerbage = mPercentVerbage
-                ' AbsoluteConfidence is not computed on this path. It keeps the value
-                ' it had on entry, capped at 100; mConfidence is not set here either.
+                ' Both confidences are the banded score, capped at 100.
+                mConfidence = CStr(mPercentMatchUp)
+                AbsoluteConfidence = mPercentMatchUp
                 If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
                 ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
                 Exit Function
@@ -1813,6 +1820,8 @@ errHandler:
                 If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
                 If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
                 AbsolutePercentVerbage = mPercentVerbage
+                mConfidence = CStr(mPercentMatchUp)
+                AbsoluteConfidence = mPercentMatchUp
                 If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
                 ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
                 Exit Function
@@ -1879,6 +1888,8 @@ errHandler:
                 If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
                 If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
                 AbsolutePercentVerbage = mPercentVerbage
+                mConfidence = CStr(mPercentMatchUp)
+                AbsoluteConfidence = mPercentMatchUp
                 If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
                 ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
                 Exit Function
@@ -1944,6 +1955,8 @@ errHandler:
                 If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
                 If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
                 AbsolutePercentVerbage = mPercentVerbage
+                mConfidence = CStr(mPercentMatchUp)
+                AbsoluteConfidence = mPercentMatchUp
                 If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
                 ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
                 Exit Function
@@ -2009,6 +2022,8 @@ errHandler:
                 If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
                 If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
                 AbsolutePercentVerbage = mPercentVerbage
+                mConfidence = CStr(mPercentMatchUp)
+                AbsoluteConfidence = mPercentMatchUp
                 If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
                 ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
                 Exit Function
@@ -2074,6 +2089,8 @@ errHandler:
                 If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
                 If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
                 AbsolutePercentVerbage = mPercentVerbage
+                mConfidence = CStr(mPercentMatchUp)
+                AbsoluteConfidence = mPercentMatchUp
                 If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
                 ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
                 Exit Function
@@ -2139,6 +2156,8 @@ errHandler:
                 If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
                 If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
                 AbsolutePercentVerbage = mPercentVerbage
+                mConfidence = CStr(mPercentMatchUp)
+                AbsoluteConfidence = mPercentMatchUp
                 If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
                 ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
                 Exit Function
@@ -2204,6 +2223,8 @@ errHandler:
                 If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
                 If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
                 AbsolutePercentVerbage = mPercentVerbage
+                mConfidence = CStr(mPercentMatchUp)
+                AbsoluteConfidence = mPercentMatchUp
                 If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
                 ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
                 Exit Function
@@ -2269,6 +2290,8 @@ errHandler:
                 If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
                 If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
                 AbsolutePercentVerbage = mPercentVerbage
+                mConfidence = CStr(mPercentMatchUp)
+                AbsoluteConfidence = mPercentMatchUp
                 If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
                 ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
                 Exit Function
@@ -2334,6 +2357,8 @@ errHandler:
                 If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
                 If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
                 AbsolutePercentVerbage = mPercentVerbage
+                mConfidence = CStr(mPercentMatchUp)
+                AbsoluteConfidence = mPercentMatchUp
                 If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
                 ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
                 Exit Function
@@ -2401,6 +2426,8 @@ errHandler:
                 If mPercentMatchUp > AlphaLow And mPercentMatchUp < BetaHigh Then mPercentVerbage = "UNSURE"
                 If mPercentMatchUp >= BetaHigh Then mPercentVerbage = "MATCH"
                 AbsolutePercentVerbage = mPercentVerbage
+                mConfidence = CStr(mPercentMatchUp)
+                AbsoluteConfidence = mPercentMatchUp
                 If AbsoluteConfidence > 100 Then AbsoluteConfidence = 100
                 ScoreSampleAgainstMaster = CStr(mPercentMatchUp)
                 Exit Function

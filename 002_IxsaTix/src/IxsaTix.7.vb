@@ -49,8 +49,6 @@ Partial Public Class IxsaTix
                 ' Zones 4 and 5 are skipped when their top and bottom rows meet.
                 If Not ((Zone = 4 Or Zone = 5) And TopRow = BottomRow) Then
                     For J As Integer = LeftCol To RightCol
-                        ' Zone 1 restarts its count on every column, so only its last column counts.
-                        If Zone = 1 Then BitCount = 0
                         For I As Integer = TopRow To BottomRow Step -1
                             If DArray(I, J) = 1 Then
                                 BitCount = BitCount + 1

@@ -163,9 +163,9 @@ ErrorTrap:
         FeatureCheckDone = True
         era = 1
 
-        ' M44 is not checked for zero here. S44/M44 then gives an infinite or NaN Double, CInt
-        ' raises an error, and ErrorTrap runs with GlobalReturnCode still at its entry value.
-        PercentDifferenceMtoS = CInt(((S44) / M44) * 10)
+        ' A zero M44 leaves the ratio at 0, as the checks below do.
+        PercentDifferenceMtoS = 0
+        If M44 > 0 Then PercentDifferenceMtoS = CInt(((S44) / M44) * 10)
         MsgBox("Line 18342 PercentDifferenceMtoS = " & PercentDifferenceMtoS.ToString)
 
         ' Values over 40 mean S44 is more than about four times M44. For example, S44=250 and
@@ -324,6 +324,8 @@ ErrorTrap:
             Else
                 If LastReturnCode < 60 Then
                     LastReturnCode = 30
+                    GlobalReturnCode = LastReturnCode
+                    Exit Sub
                 Else
 
                 End If
@@ -349,7 +351,6 @@ ErrorTrap:
             End If
             'Must Also verify tops Just to Be sure 
             'A2 A3 A4 A5 A6 A7 A8 A9 A10
-            LastReturnCode = GlobalReturnCode
             If M44 > 0 Then
 
                 ID1 = CInt((S44 / M44) * 10)
@@ -389,8 +390,8 @@ ErrorTrap:
                 ID11 = CInt((S34 / M34) * 10)
             End If
 
-            ' ID8 and ID9 come from M23 and M26. The score stays as on entry only when one of them
-            ' is within about 5%.
+            ' ID8 and ID9 come from M23 and M26. The score computed above stays only when one of
+            ' them is within about 5%.
             If ID8 = 10 Or ID9 = 10 Then
 
             Else
@@ -581,15 +582,11 @@ ErrorTrap:
             mystrValue = sNumber
             ' Trim removes only leading and trailing spaces.
             mystrValue = Trim(mystrValue)
+            ' Empty input gives "0000000000000001". Shorter input is left-padded with zeros, so
+            ' "123" gives "0000000000000123". Input of 16 or more characters is kept whole.
             If mystrValue = "" Then
                 mAccountNumber = "0000000000000001"
-            Else
-                mAccountNumber = mystrValue
-            End If
-            ' Shorter input is left-padded with zeros, so "123" gives "0000000000000123". Empty
-            ' input also reaches this step, so mAccountNumber ends as sixteen zeros. Input of 16
-            ' or more characters is kept whole.
-            If Len(mystrValue) < 16 Then
+            ElseIf Len(mystrValue) < 16 Then
                 mAccountNumber = Right("0000000000000000" & mystrValue, 16)
             Else
                 mAccountNumber = mystrValue
@@ -599,7 +596,7 @@ ErrorTrap:
             Return mystrValue
         End Get
         Set(ByVal value As String)
-            mAccountNumber = mystrValue
+            mAccountNumber = value
         End Set
     End Property
 

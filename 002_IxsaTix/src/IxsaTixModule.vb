@@ -14,7 +14,7 @@ Partial Public Class IxsaTix
         Dim Hfirst, HSecond, HThird, HFourth As String
         Dim FirstC, SecondC, ThirdC, FourthC As String
 
-        strHexIn = HexIn
+        strHexIn = UCase(HexIn)
 
         Hfirst = Mid(strHexIn, 1, 2)
         FirstC = Mid(strHexIn, 1, 1)
@@ -26,9 +26,8 @@ Partial Public Class IxsaTix
         ' throws, and with no error handler the exception reaches the caller.
         TestDec = CInt("&H" & Hfirst)
 
-        ' Only uppercase A to F are mapped. A digit is left as is, and any other character,
-        ' lowercase letters included, makes Val return 0 for that position. Example: "1a2f" gives
-        ' 4096 + 0 + 32 + 15 = 4143.
+        ' The input is upper-cased above, so "1a2f" reads as "1A2F". A to F are mapped, a digit is
+        ' left as is, and any other character makes Val return 0 for that position.
         Select Case FirstC
             Case "A"
                 FirstC = 10
@@ -854,9 +853,8 @@ BadEnd:
 
         'Look for only the verticals here.
         c = Math.Abs(M14 - M13) - Math.Abs(S14 - S13)
-        ' c is signed, so a wider S span than M span gives a negative c and also earns the +4.
-        ' Example: M14-M13 = 20 and S14-S13 = 50 give c = -30.
-        If c < 15 Then GlobalReturnCode = GlobalReturnCode + 4
+        ' Only spans within 15 of each other, either way, earn the +4.
+        If Math.Abs(c) < 15 Then GlobalReturnCode = GlobalReturnCode + 4
 
 
         'Look for minors

@@ -1,7 +1,8 @@
 Namespace My
 
     ''' <summary>
-    ''' The program's own settings: MyAccuracy is the accuracy level last chosen on the slider.
+    ''' The program's own settings: MyAccuracy is the accuracy level last chosen on the slider, 7
+    ''' until one is chosen.
     ''' </summary>
     Partial Friend NotInheritable Class MySettings
         Inherits Global.System.Configuration.ApplicationSettingsBase
@@ -15,7 +16,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
-         Global.System.Configuration.DefaultSettingValueAttribute("0")>
+         Global.System.Configuration.DefaultSettingValueAttribute("7")>
         Public Property MyAccuracy() As Integer
             Get
                 Return CType(Me("MyAccuracy"), Integer)

@@ -195,10 +195,6 @@ Public Class frmMain
 
 
         ' With no saved accuracy the setting's default, 7, is read.
-        If My.Settings("MyAccuracy") Is Nothing Then
-            My.Settings("MyAccuracy") = 7
-            My.Settings.Save()
-        End If
         MyAccuracy = My.Settings("MyAccuracy")
         ' The trackbar accepts 0 to 9. A stored value outside that range throws.
         tbAccuracy.Value = MyAccuracy

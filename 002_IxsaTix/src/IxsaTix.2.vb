@@ -9,7 +9,6 @@ Partial Public Class IxsaTix
     Private Sub BuildSlantValues()
         Dim x As Integer = 1
         Dim y As Integer = 1
-        Dim m As Double = 0
         Dim ang As Double = 0
         Dim r As Double = 0
 
@@ -24,9 +23,7 @@ Partial Public Class IxsaTix
         ' get change in y average to plate 1 and average of 2 to tail 1
         y = System.Math.Abs(Val(DFArray( 21))- Val(DFArray( 16)))
         x = System.Math.Abs(Val(DFArray( 22))- Val(DFArray( 17)))
-        ' Double division of the two Integer deltas. For example, slots 21/16 = 50/30 and 22/17 =
-        ' 40/30 give y = 20, x = 10 and m = 0.5.
-        m = x / y
+        ' For example, slots 21/16 = 50/30 and 22/17 = 40/30 give y = 20 and x = 10.
         Dim num As Double = 0
         Dim ans As Double
         Dim pl As Integer = 1
@@ -60,7 +57,6 @@ Partial Public Class IxsaTix
             'Get BK 2 Slant Angle
             y = System.Math.Abs(Val(DFArray( 31))- Val(DFArray( 26)))
             x = System.Math.Abs(Val(DFArray( 32))- Val(DFArray( 27)))
-            m = x / y
             num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
             If Val(DFArray( 31))- Val(DFArray( 26))< 0 Then
@@ -87,7 +83,6 @@ Partial Public Class IxsaTix
             'Get BK 3 Slant Angle
             y = System.Math.Abs(Val(DFArray( 88)))
             x = System.Math.Abs(Val(DFArray( 83)))
-            m = x / y
             num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
             If Val(DFArray( 41))- Val(DFArray( 36))< 0 Then
@@ -111,7 +106,6 @@ Partial Public Class IxsaTix
             'Get BK 4 Slant Angle
             y = System.Math.Abs(Val(DFArray( 51))- Val(DFArray( 46)))
             x = System.Math.Abs(Val(DFArray( 52))- Val(DFArray( 47)))
-            m = x / y
             num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
             If Val(DFArray( 51))- Val(DFArray( 46))< 0 Then
@@ -135,7 +129,6 @@ Partial Public Class IxsaTix
             'Get BK 5 Slant Angle
             y = System.Math.Abs(Val(DFArray( 61))- Val(DFArray( 56)))
             x = System.Math.Abs(Val(DFArray( 62))- Val(DFArray( 57)))
-            m = x / y
             num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
             If Val(DFArray( 61))- Val(DFArray( 56))< 0 Then
@@ -171,7 +164,6 @@ Normalize:
     Private Sub BuildSlantValues2()
         Dim x As Integer = 1
         Dim y As Integer = 1
-        Dim m As Double = 0
         Dim ang As Double = 0
         Dim r As Double = 0
 
@@ -184,7 +176,6 @@ Normalize:
         ' get change in y average to plate 1 and average of 2 to tail 1
         y = System.Math.Abs(Val(DFArray( 15))- Val(DFArray( 16)))
         x = System.Math.Abs(Val(DFArray( 21))- Val(DFArray( 22)))
-        m = x / y
         Dim num As Double = 0
         Dim ans As Double
         Dim pl As Integer = 1
@@ -211,7 +202,6 @@ Normalize:
             'Get BK 2 Slant Angle
             y = System.Math.Abs(Val(DFArray( 31))- Val(DFArray( 26)))
             x = System.Math.Abs(Val(DFArray( 32))- Val(DFArray( 27)))
-            m = x / y
             num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
             If Val(DFArray( 31))- Val(DFArray( 26))< 0 Then
@@ -235,7 +225,6 @@ Normalize:
             'Get BK 3 Slant Angle
             y = System.Math.Abs(Val(DFArray( 88)))
             x = System.Math.Abs(Val(DFArray( 83)))
-            m = x / y
             num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
             If Val(DFArray( 41))- Val(DFArray( 36))< 0 Then
@@ -259,7 +248,6 @@ Normalize:
             'Get BK 4 Slant Angle
             y = System.Math.Abs(Val(DFArray( 51))- Val(DFArray( 46)))
             x = System.Math.Abs(Val(DFArray( 52))- Val(DFArray( 47)))
-            m = x / y
             num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
             If Val(DFArray( 51))- Val(DFArray( 46))< 0 Then
@@ -283,7 +271,6 @@ Normalize:
             'Get BK 5 Slant Angle
             y = System.Math.Abs(Val(DFArray( 61))- Val(DFArray( 56)))
             x = System.Math.Abs(Val(DFArray( 62))- Val(DFArray( 57)))
-            m = x / y
             num = System.Math.Atan2(x, y)
             ans = num * 57.29564553093965
             If Val(DFArray( 61))- Val(DFArray( 56))< 0 Then

@@ -1451,41 +1451,6 @@ Partial Public Class IxsaTix
             MyString = MyString & Right("00000000" & FeatureArray(55), 8) & Right("00000000" & FeatureArray(56), 8)
             MyString = MyString & Right("00000000" & FeatureArray(57), 8)
 
-            Dim frst As String = ""
-            frst = "S1 dots = " & FeatureArray(1) & vbCrLf & "S2 dots = " & FeatureArray(2) & vbCrLf & "S1 Start X = " & FeatureArray(13) & _
-                vbCrLf & "S1 End X = " & FeatureArray(14) & vbCrLf
-            frst = frst & "S2 Start X = " & FeatureArray(15) & vbCrLf & "S2 End X= " & FeatureArray(16) & vbCrLf & "Num Segments = " & _
-                FeatureArray(39) & vbCrLf & "Num Black Dots = " & FeatureArray(44) & vbCrLf
-            frst = frst & "Start = " & FeatureArray(51) & vbCrLf & "End = " & FeatureArray(52) & vbCrLf & "S1 Length = " & FeatureArray(4) & _
-               vbCrLf & "S2 Length = " & FeatureArray(5) & vbCrLf
-            frst = frst & "Overall Ave Width = " & FeatureArray(12) & vbCrLf & "Col Center = " & FeatureArray(32) & _
-                vbCrLf & "Number of Voids = " & FeatureArray(38) & vbCrLf
-            frst = frst & "Left Half Density = " & FeatureArray(48) & vbCrLf & "Overall Length = " & FeatureArray(50) & _
-                vbCrLf & "Right Half Density = " & FeatureArray(45) & vbCrLf
-            frst = frst & "Ave Segment Width = " & FeatureArray(57) & vbCrLf & "S1 Start Y = " & FeatureArray(19) & _
-                vbCrLf & "S1 End Y = " & FeatureArray(20) & vbCrLf
-            frst = frst & "S2 Start Y = " & FeatureArray(21) & vbCrLf & "S2 End Y = " & FeatureArray(22) & _
-                vbCrLf & "S1 Height = " & FeatureArray(7) & vbCrLf & "S2 Height = " & FeatureArray(8) & vbCrLf
-            frst = frst & "Highest Top Point = " & FeatureArray(46) & vbCrLf & "Overall Average Height = " & FeatureArray(9) & vbCrLf & _
-                "S1 Density = " & FeatureArray(27) & vbCrLf
-            frst = frst & "S2 Density = " & FeatureArray(28) & vbCrLf & "Center Of Mass X = " & FeatureArray(3) & _
-                vbCrLf & "Center Of Mass Y = " & FeatureArray(31) & vbCrLf
-            frst = frst & "S1 Center Of Mass = " & FeatureArray(17) & vbCrLf & "S2 Center Of Mass = " & FeatureArray(18) & _
-                vbCrLf & "Row Center = " & FeatureArray(33) & vbCrLf
-            frst = frst & "S1 Inter Stroke = " & FeatureArray(10) & vbCrLf & "S2 Inter Stroke = " & FeatureArray(11) & _
-                vbCrLf & "S1 Len to Height Ratio = " & FeatureArray(29) & vbCrLf
-            frst = frst & "S2 Len to Height Ratio = " & FeatureArray(30) & vbCrLf & "Overall Height = " & FeatureArray(41) & _
-                vbCrLf & "Top Half Density = " & FeatureArray(40) & vbCrLf
-            frst = frst & "Bottom Half Density = " & FeatureArray(42) & vbCrLf & "Height of Lowest Point = " & FeatureArray(43) & _
-                vbCrLf & "S1 Slant = " & FeatureArray(54) & vbCrLf
-            frst = frst & "Overall Slant = " & FeatureArray(6) & vbCrLf & "S2 Slant = " & FeatureArray(34) & vbCrLf & "S1 InterTop = " & _
-                FeatureArray(36) & vbCrLf & "S2 InterTop = " & FeatureArray(37) & vbCrLf
-            frst = frst & "Vertical Center Row = " & FeatureArray(47) & vbCrLf & "Average Height = " & _
-                FeatureArray(55) & vbCrLf & "FLHR = " & FeatureArray(35) & vbCrLf
-            frst = frst & "First Top Protrusion = " & FeatureArray(53) & vbCrLf & "First Bottom Protrusion = " & FeatureArray(49) & vbCrLf & _
-                "Number Of Horizontal Voids = " & FeatureArray(56) & vbCrLf
-            frst = frst & "S1 Inter Bottom = " & FeatureArray(24) & vbCrLf & "S2 Inter Bottom = " & FeatureArray(25) & vbCrLf & _
-                "S1 Character Class = " & FeatureArray(23) & vbCrLf & "S2 Character Class = " & FeatureArray(26) & vbCrLf
             GetESString = MyString
         End Using
         Exit Function

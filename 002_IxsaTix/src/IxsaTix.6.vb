@@ -1141,7 +1141,6 @@ LoopExit9:
             Else
                 FeatureArray(34) = ParallelogramSlope1.ToString
             End If
-            Dim TotalSoFar2 As Integer = 0
             Dim LeftMostPoint2 As Integer = 0
             Dim WhereRowStartsYY2 As Integer = 0
             Dim WhereRowEndsYY2 As Integer = 0

@@ -20,9 +20,9 @@ Public Class frmMain
         End If
         Dim myOpenResult As Integer
         myOpenResult = OpenFileDialog1.ShowDialog
-        ' VB reads this as (myOpenResult = Cancel) = True. On Cancel the previous picture and
-        ' FileNameInUse stay, so later Store and Compare still use the earlier file.
-        If myOpenResult = (Windows.Forms.DialogResult.Cancel) = True Then
+        ' On Cancel the previous picture and FileNameInUse stay, so later Store and Compare still
+        ' use the earlier file.
+        If myOpenResult = DialogResult.Cancel Then
         Else
             PictureBox1.Image?.Dispose()
             PictureBox1.Image = Image.FromFile(OpenFileDialog1.FileName)
@@ -51,13 +51,8 @@ Public Class frmMain
     ''' </summary>
     Private Function GetLastSigNumber(ByVal AccountNumber As String) As Long
         Dim era As Integer = 0
-        Dim cmdAny As New OleDbCommand
-        Dim adpAny As New OleDbDataAdapter
-        Dim dtbAny As New DataTable
         Dim strsql As String
-        Dim builder As New OleDbCommandBuilder
         Dim cnxsig As OleDbConnection
-        Dim intLastSigNumber As Integer = 0
         Dim MyLastSigNumber$ = "0"
         cnxsig = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=C:\SigRecDB\MySigRec.mdb; User ID=admin; Password =;")
         Try
@@ -66,7 +61,6 @@ Public Class frmMain
             strsql = "SELECT (SigNumber) FROM tblSigRec WHERE [AccountNumber]=@AccountNumber order by SigNumber DESC"
             era = 12
             Dim cmdListDB As New OleDbCommand(strsql, cnxsig)
-            cmdListDB = New OleDbCommand(strsql, cnxsig)
             cmdListDB.Parameters.AddWithValue("@AccountNumber", txtNumber.Text)
             cmdListDB.ExecuteNonQuery()
             era = 13
@@ -77,14 +71,14 @@ Public Class frmMain
                     MyLastSigNumber$ = readerListDB("SigNumber")
                 Else
                     ' The local string keeps its starting "0", so a null first row returns 0.
-                    LastSigNumber = CLng("0000000000")
+                    LastSigNumber = 0
                 End If
                 ' Pads to ten characters and keeps the last ten, so 3 becomes "0000000003" and
                 ' then 3 again. Longer values lose their leading digits.
-                Dim MyLastSigNumS$ = Microsoft.VisualBasic.Right(("0000000000" & MyLastSigNumber$.ToString), 10)
+                Dim MyLastSigNumS$ = Microsoft.VisualBasic.Right(("0000000000" & MyLastSigNumber$), 10)
                 Dim MyLastSigNum As Long = Val(MyLastSigNumS$)
                 ' Returns on the first row. DESC ordering makes that row the highest number.
-                Return Val(MyLastSigNum)
+                Return MyLastSigNum
             End While
             readerListDB.Close()
         Catch ex As Exception
@@ -105,18 +99,14 @@ Public Class frmMain
     Private Function CountSigRecords(ByVal AccountNumber As String) As Integer
         Dim NoOfRecords As Integer
         Dim era As Integer = 0
-        Dim cmdAny As New OleDbCommand
-        Dim adpAny As New OleDbDataAdapter
         Dim cnxsigcount As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=C:\SigRecDB\MySigRec.mdb; User ID=admin; Password =;")
         ' Open runs outside the Try, so a failure to open reaches the caller uncaught.
         If cnxsigcount.State = ConnectionState.Closed Then cnxsigcount.Open()
         Try
             Dim strsql As String = "Select COUNT(*) FROM tblSigRec WHERE [AccountNumber]=@AccountNumber "
             era = 12
-            Dim myAccountNumber As String = txtNumber.Text
             Dim cmdListDB As New OleDbCommand(strsql, cnxsigcount)
-            cmdListDB = New OleDbCommand(strsql, cnxsigcount)
-            cmdListDB.Parameters.AddWithValue("@AccountNumber", myAccountNumber)
+            cmdListDB.Parameters.AddWithValue("@AccountNumber", txtNumber.Text)
             cmdListDB.ExecuteNonQuery()
             era = 13
             Dim readerListDB As OleDbDataReader = cmdListDB.ExecuteReader
@@ -140,16 +130,13 @@ Public Class frmMain
     ''' </summary>
     Private Function CountRecords() As Long
         Dim era As Integer = 0
-        Dim cmdAny As New OleDbCommand
-        Dim adpAny As New OleDbDataAdapter
         Dim cnxsigcount As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=C:\SigRecDB\MySigRec.mdb; User ID=admin; Password =;")
         If cnxsigcount.State = ConnectionState.Closed Then cnxsigcount.Open()
         Try
-            Dim cmdListDB As New OleDbCommand
             era = 10
             Dim strsql As String = "Select COUNT(*) FROM tblSigRec "
             era = 20
-            cmdListDB = New OleDbCommand(strsql, cnxsigcount)
+            Dim cmdListDB As New OleDbCommand(strsql, cnxsigcount)
             era = 30
             Dim readerListDB As OleDbDataReader = cmdListDB.ExecuteReader
             era = 101
@@ -234,19 +221,14 @@ Public Class frmMain
     ''' Ignores AccountNumber and reads the file last picked in cmdOpen.
     ''' </summary>
     Private Function GetMasterSignature(ByVal AccountNumber As String) As String
-        Dim Era As Integer = 0
-        Dim MySignature As String = ""
         'Returns Encrypted Signature
-        MySignature = MySignatureRecognition.GetESString(FileNameInUse)
-        Return MySignature
+        Return MySignatureRecognition.GetESString(FileNameInUse)
     End Function
     ''' <summary>
     ''' Appends one sample row for the account. The Signature column is always written as "".
     ''' </summary>
     Private Sub StoreSignature(ByVal AccountNumber As String)
         Dim era As Integer = 0
-        Dim cmdAny As New OleDbCommand
-        Dim adpAny As New OleDbDataAdapter
         Dim cnxAny As OleDbConnection
         Dim MySignature$ = ""
         Dim strsql As String
@@ -254,18 +236,15 @@ Public Class frmMain
         cnxAny = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=C:\SigRecDB\MySigRec.mdb; User ID=admin; Password =;")
         Try
             If cnxAny.State = ConnectionState.Closed Then cnxAny.Open()
-            Dim cmdStoreSig As New OleDbCommand
             ' Example: with 2 samples on file, this row gets SigNumber 3.
             Dim MySigNum As Long = LastSignerNumber + 1
-            Dim MySigNumber$ = Microsoft.VisualBasic.Right(("0000000000" & Trim(MySigNum).ToString), 10)
             ' Parameter order must match this column list, because binding is by position.
             strsql = "INSERT INTO tblSigRec ([AccountNumber],[SigNumber],[Name],[Signature],[ESRecord] ) VALUES (@AccountNumber, @SigNumber, @Name,@Signature,@ESRecord) "
-            If cnxAny.State = ConnectionState.Closed Then cnxAny.Open()
-            cmdStoreSig = New OleDbCommand(strsql, cnxAny)
+            Dim cmdStoreSig As New OleDbCommand(strsql, cnxAny)
             era = 170
             ' Same ten character padding as txtNumber_LostFocus, so the stored account matches
             ' what the lookups query.
-            Dim MyAccountNumber$ = Microsoft.VisualBasic.Right(("0000000000" & Trim(txtNumber.Text).ToString), 10)
+            Dim MyAccountNumber$ = Microsoft.VisualBasic.Right(("0000000000" & Trim(txtNumber.Text)), 10)
             cmdStoreSig.Parameters.AddWithValue("@AccountNumber", MyAccountNumber$)
             cmdStoreSig.Parameters.AddWithValue("@SigNumber", MySigNum)
             cmdStoreSig.Parameters.AddWithValue("@Name", Trim(txtMyName.Text))
@@ -345,11 +324,7 @@ Public Class frmMain
     ''' </summary>
     Private Function FindName(ByVal AccountNumber As String) As String
         Dim era As Integer = 0
-        Dim cmdAny As New OleDbCommand
-        Dim adpAny As New OleDbDataAdapter
-        Dim dtbAny As New DataTable
         Dim strsql As String
-        Dim builder As New OleDbCommandBuilder
         Dim cnxsig As OleDbConnection
         Dim myLastName$ = ""
         cnxsig = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=C:\SigRecDB\MySigRec.mdb; User ID=admin; Password =;")
@@ -357,10 +332,8 @@ Public Class frmMain
             If cnxsig.State = ConnectionState.Closed Then cnxsig.Open()
             strsql = "SELECT (Name) FROM tblSigRec WHERE [AccountNumber]=@AccountNumber "
             era = 12
-            Dim myAccountNumber As String = txtNumber.Text
             Dim cmdListDB As New OleDbCommand(strsql, cnxsig)
-            cmdListDB = New OleDbCommand(strsql, cnxsig)
-            cmdListDB.Parameters.AddWithValue("@AccountNumber", myAccountNumber)
+            cmdListDB.Parameters.AddWithValue("@AccountNumber", txtNumber.Text)
             cmdListDB.ExecuteNonQuery()
             era = 13
             Dim readerListDB As OleDbDataReader = cmdListDB.ExecuteReader
@@ -393,7 +366,7 @@ Public Class frmMain
     Private Sub txtNumber_LostFocus(sender As Object, e As EventArgs) Handles txtNumber.LostFocus
         ' Left-pads to ten characters: "555-1234" becomes "00555-1234", and a blank box becomes
         ' "0000000000". Anything over ten keeps only the last ten.
-        txtNumber.Text = Microsoft.VisualBasic.Right(("0000000000" & Trim(txtNumber.Text).ToString), 10)
+        txtNumber.Text = Microsoft.VisualBasic.Right(("0000000000" & Trim(txtNumber.Text)), 10)
         txtMyName.Text = FindName(txtNumber.Text)
     End Sub
     ''' <summary>
@@ -401,28 +374,19 @@ Public Class frmMain
     ''' two characters.
     ''' </summary>
     Private Function GetESRecord(ByVal Index As Integer) As String
-        Dim myIndex As Integer = Index
         Dim era As Integer = 0
-        Dim cmdAny As New OleDbCommand
-        Dim adpAny As New OleDbDataAdapter
-        Dim dtbAny As New DataTable
         Dim strsql As String
-        Dim builder As New OleDbCommandBuilder
         Dim cnxsig As OleDbConnection
-        Dim cnxIndex As Integer = 0
-        Dim ESRecord$ = ""
         Dim myESRecord$ = ""
         cnxsig = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=C:\SigRecDB\MySigRec.mdb; User ID=admin; Password =;")
         Try
             If cnxsig.State = ConnectionState.Closed Then cnxsig.Open()
             strsql = "SELECT (ESRecord) FROM tblSigRec WHERE ([AccountNumber]=@AccountNumber) and SigNumber = @ESRecord "
             era = 12
-            Dim myAccountNumber As String = txtNumber.Text
             Dim cmdListDB As New OleDbCommand(strsql, cnxsig)
-            cmdListDB = New OleDbCommand(strsql, cnxsig)
-            cmdListDB.Parameters.AddWithValue("@AccountNumber", myAccountNumber)
+            cmdListDB.Parameters.AddWithValue("@AccountNumber", txtNumber.Text)
             ' Added under the name @SigNumber, but by position it fills @ESRecord in the SQL.
-            cmdListDB.Parameters.AddWithValue("@SigNumber", myIndex)
+            cmdListDB.Parameters.AddWithValue("@SigNumber", Index)
             cmdListDB.ExecuteNonQuery()
             era = 13
             Dim readerListDB As OleDbDataReader = cmdListDB.ExecuteReader
@@ -459,7 +423,7 @@ Public Class frmMain
         Dim MyCompareResults As String
         Dim MyScore$ = "0"
         Dim MyCompareScoreStr$
-        Dim MPSTR$ = ""
+        Dim MasterTemplate$ = ""
         Dim ESRecord$ = ""
         Dim NumberOfSigs As Integer = 0
         Dim MaxScore As Integer = 0
@@ -472,11 +436,11 @@ Public Class frmMain
         MySignatureRecognition.SetPrecisionLevel(MyAccuracy)
         Dim MySignature$
         MySignature$ = GetMasterSignature(txtNumber.Text)
-        MPSTR$ = MySignatureRecognition.GetMasterES22(MySignature$)
+        MasterTemplate$ = MySignatureRecognition.GetMasterES22(MySignature$)
         Dim MyCompareScoreInt As Integer
         For CompareIndex As Integer = 1 To NumberOfSigs
             ESRecord = GetESRecord(CompareIndex)
-            MyCompareResults = MySignatureRecognition.CompareSignatures22(MPSTR$, ESRecord)
+            MyCompareResults = MySignatureRecognition.CompareSignatures22(MasterTemplate$, ESRecord)
             If Trim(MyCompareResults) = "Not Authorized" Then
                 MsgBox("IxsaTix Requires Valid License Key")
                 End
@@ -500,10 +464,10 @@ Public Class frmMain
         End If
         ' Example: accuracy 7 becomes "70", and the string is compared with the numeric cases
         ' below.
-        Dim MyAccuracyNumber As Integer = Val(MyAccuracy) * 10
-        Dim myAccuraceyNumberS As String = MyAccuracyNumber.ToString
+        Dim MyAccuracyNumber As Integer = MyAccuracy * 10
+        Dim MyAccuracyNumberS As String = MyAccuracyNumber.ToString
         Dim MyAccuracyDescription As String
-        Select Case myAccuraceyNumberS
+        Select Case MyAccuracyNumberS
             Case Is = 10
                 MyAccuracyDescription = "Accuracy = Very Low"
             Case Is = 20

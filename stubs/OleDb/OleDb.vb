@@ -52,9 +52,6 @@ Namespace Global.System.Data.OleDb
         Private ReadOnly Connection As OleDbConnection
         Public ReadOnly Property Parameters As New OleDbParameterCollection()
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal CommandText As String, ByVal Connection As OleDbConnection)
             Me.CommandText = CommandText
             Me.Connection = Connection
@@ -129,12 +126,6 @@ Namespace Global.System.Data.OleDb
         Public Sub Close()
             Reader.Close()
         End Sub
-    End Class
-
-    Public Class OleDbDataAdapter
-    End Class
-
-    Public Class OleDbCommandBuilder
     End Class
 
     Public Class OleDbException

@@ -1,7 +1,4 @@
-Imports System.Convert
 Imports System.IO
-Imports System.Security.AccessControl
-Imports DI = System.Drawing.Imaging
 
 Partial Public Class IxsaTix
 
@@ -56,13 +53,7 @@ Partial Public Class IxsaTix
     End Function
 
     Private Function ConvertFileToByte(ByRef MyFileName As String) As Byte()
-        Dim BaseString As String = ""
-        Dim FN = MyFileName
-        Dim Filler As String = ""
-
-        BaseString = ConvertFileToBase64(FN)
-        Dim imageBytes As Byte() = Convert.FromBase64String(BaseString)
-        Return imageBytes
+        Return Convert.FromBase64String(ConvertFileToBase64(MyFileName))
     End Function
 
 End Class

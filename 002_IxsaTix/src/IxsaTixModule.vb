@@ -11,7 +11,7 @@ Partial Public Class IxsaTix
         '2/23/18 Quick re-write to handle hex in with hexOut as an integer
         Dim TestDec As Int32
         Dim strHexIn As String
-        Dim Hfirst, HSecond, HThird, HFourth As String
+        Dim Hfirst As String
         Dim FirstC, SecondC, ThirdC, FourthC As String
 
         strHexIn = UCase(HexIn)
@@ -842,12 +842,6 @@ BadEnd:
     ''' again.
     ''' </summary>
     Private Sub DoubleCheckValues()
-
-        Dim UAComp, UBComp, UXComp, UYComp, UZComp, UQComp, UPComp, USComp, UTComp, UUComp, UMComp As Integer
-
-        Dim TmpResult As Int32
-
-        TmpResult = GlobalReturnCode
 
         Dim c As Integer
 

@@ -1,6 +1,3 @@
-Imports System.Math
-Imports Microsoft.VisualBasic
-Imports Microsoft.VisualBasic.FileIO.FileSystem
 Partial Public Class IxsaTix
 
     ''' <summary>

@@ -283,7 +283,6 @@ ErrorTrap:
             'Center of Mass
             'M17 and M18 capture the Center of mass of s1 or s2
 
-            Dim ScomCenterBadMarks As Boolean = False
 
             If M17 > 0 Then
                 ' M18 is not checked for zero before it is used as a divisor in these tests.
@@ -496,15 +495,6 @@ ErrorTrap:
 
     Private Sub ResetVariables()
         'reset Variables
-        Dim A(64, 256) As Integer
-
-        Dim Length As Integer
-        Dim first As Integer
-        For first = 1 To 63
-            For Length = 1 To 255
-                A(first, Length) = 0
-            Next Length
-        Next first
         ' Only the field assignments outlast this call. The M and S values, GlobalReturnCode, the
         ' slant, length and character flags, and ExceptionForInk are not reset.
         FeatureCheckDone = False
@@ -520,60 +510,6 @@ ErrorTrap:
         mCumulativeProbability = 0.0#
 
         Probability = 0
-        Dim dblResult As String
-        dblResult = 0
-        Dim WTotal_AutoNumer As Long
-        WTotal_AutoNumer = 0
-        Dim XTotal_AutoNumer As Long
-        XTotal_AutoNumer = 0
-        Dim YTotal_AutoNumer As Long
-        YTotal_AutoNumer = 0
-        Dim ZTotal_AutoNumer As Long
-        ZTotal_AutoNumer = 0
-        Dim WX_AutoNumer As String
-        WX_AutoNumer = ""
-        Dim WXTotal_AutoNumer As Integer
-        WXTotal_AutoNumer = 0
-        Dim SucessInserted As Integer
-        SucessInserted = 0
-
-        Dim BarCodeOne As String
-        BarCodeOne = ""
-
-        Dim AerrorNumber As Integer
-        AerrorNumber = 0
-
-        Dim WaveAZBarCode As Integer
-        WaveAZBarCode = 0
-
-        Dim RecordCount As Integer
-        RecordCount = 0
-        Dim RecordIndex As Integer
-        RecordIndex = 0
-        Dim FieldIndex As Integer
-        FieldIndex = 0
-        Dim ResultCode As Integer
-        ResultCode = 0
-        Dim ResultText As String
-        ResultText = ""
-        Dim RetryCount As Integer
-        RetryCount = 0
-        Dim StatusText As String
-        StatusText = ""
-        Dim MessageText As String
-        MessageText = ""
-        Dim LineCount As Integer
-        LineCount = 0
-        Dim FirstText As String
-        FirstText = ""
-        Dim SecondText As String
-        SecondText = ""
-        Dim ThirdText As String
-        ThirdText = ""
-        Dim FourthText As String
-        FourthText = ""
-        Dim FifthText As String
-        FifthText = ""
 
     End Sub
 

@@ -20,14 +20,11 @@ Partial Public Class IxsaTix
         '------------------------------------------------------------------------------------------
         On Error GoTo CatchError
         Dim file() As Byte = ConvertFileToByte(MyFileName)  ' Convert signature to byte pointer
-        Dim NumBytes As Integer = file.Length()         ' Get the number of bytes in the array
         Dim LineNumber As Integer = 0
         Dim kk As Integer = 0
         Dim Ending3 As String = "None"
         LineNumber = 300
-        Dim msg As String = ""
         LineNumber = 301
-        Dim MyString2 As String = ""
         LineNumber = 302
         Dim YY, XX As Integer
         ' VB bounds are upper indices, giving rows 0..65 and columns 0..257. The work uses rows
@@ -43,7 +40,6 @@ Partial Public Class IxsaTix
         Using ms As New MemoryStream(file)                ' Create a memory stream from the file pointer
             LineNumber = 2
             Dim oImage As Image = Bitmap.FromStream(ms) ' Create an image from the memory stream
-            Dim WidthRatio As Single = 1.0
             LineNumber = 3
             Dim OldWidth As Integer = 0
             Dim OldHeight As Integer = 0
@@ -94,7 +90,7 @@ Partial Public Class IxsaTix
             Dim Holder As String = "."                      ' Options "." For bmp or "[X]" for HTML
             MyString = ""
             Dim ComboText As Integer = 0
-            Dim MyRed, MyY As Single
+            Dim MyRed As Single
             Dim YY1, XX1 As Integer
             Dim PTR As Integer = 0                             ' Used with start record to denote 'XXX' pointers in a given column if 2 or more
             Dim InterStroke As Integer = 0
@@ -197,8 +193,6 @@ Partial Public Class IxsaTix
                     End If
                 Next YY
             Next XX
-            Dim Dotr As Integer = 0
-            Dim Doti As Integer = 0
             Dim DotiBottom As Integer = 0
             ' The stub rule changes only ColsMap; DArray keeps those pixels.
             For XX = 0 To 255           ' Process to remove vertical stubs that are caused by scanning errors
@@ -352,8 +346,6 @@ Partial Public Class IxsaTix
                 FeatureArray(kk) = "0"
             Next kk
             FeatureArray(44) = CleanDotCount.ToString
-            Dim j2 As Integer = 0
-            Dim LXP2 As Integer = 256
             Dim RightXPos As Integer = 0
             ' S1 always starts at column 1 because of the shift.
             FeatureArray(13) = "1"
@@ -401,8 +393,7 @@ Partial Public Class IxsaTix
             If Int(FeatureArray(50)) - Int(FeatureArray(14)) < 3 Then FeatureArray(39) = "1" : Ending3 = "Next 6"
             LineNumber = 441
             Dim NewS1 As String
-            Dim ColDivisor As Integer, TrueDivisor As Integer
-            Dim HeightVal, LengthVal As Integer
+            Dim ColDivisor As Integer
             LineNumber = 4411
             NewS1 = ""
             LineNumber = 442
@@ -1342,7 +1333,6 @@ Partial Public Class IxsaTix
             ' S1 inter bottom
             ColDivisor = 0
             ColDivisor2 = 0
-            Dim BottomMark As Integer = 0
             S1EndX = Int(Val(FeatureArray(14)))
             Dim BottomY1 As Integer = 0
             Dim BottomX1 As Integer = 0

@@ -575,7 +575,6 @@ BadEnd:
         Dim ResetString As String
         ResetString = ResetSystem()
 
-        Dim DebugString As String
         Dim UseAIString As String
         UseAIString = "True"
 

@@ -70,7 +70,6 @@ Partial Public Class IxsaTix
 
         Dim SampleVSMasterPercent As Integer
         Dim MasterVSSamplePercent As Integer
-        Dim SampleVolumeOK As Boolean = False
 
         If mSignatureType = "MASTER" Then MasterVolume = MasterSigVolume
         If mSignatureType = "SAMPLE" Then SampleVolume = MasterSigVolume

@@ -84,8 +84,6 @@ Partial Public Class IxsaTix
             loopvar = 300
             Dim WidthCtr As Integer
             Dim HeightCtr As Integer
-            Dim Wid1 As Integer = bmpOut2.Width
-            Dim Ht1 As Integer = bmpOut2.Height
             loopvar = 1000
             For i = 1 To 64
                 loopvar = 301
@@ -100,7 +98,6 @@ Partial Public Class IxsaTix
             Dim rtn As Byte
             Dim gtn As Byte
             Dim btn As Byte
-            Dim Placeholder As String = "."
             zz = ""
             Dim ctrc As Integer = 0
             Dim rtwo As Single
@@ -199,7 +196,6 @@ Partial Public Class IxsaTix
                     End If
                 Next i
             Next j
-            Dim CountDots As Integer = 0
             Dim ColumnCount As Integer = 0
             ColumnCount = 0
             For j = 0 To 255
@@ -328,7 +324,6 @@ Partial Public Class IxsaTix
                 CResults = CResults & ColsMap(kk).ToString & ","
                 If kk Mod 64 = 0 Then CResults = CResults & vbNewLine
             Next kk
-            Dim FinalString As String = CResults
             'BEGIN DATA GATHERING
             LeftTopY = 0
             LeftTopX = 0
@@ -343,7 +338,6 @@ Partial Public Class IxsaTix
             FeatureArray(44) = iTotalDots.ToString
 
             ColumnCount = 0
-            Dim FinishedS3 As Integer = 256
             Dim S3Start As Integer = 0
 
             FeatureArray(13) = "1"
@@ -969,15 +963,8 @@ LastBit:
             Dim WhereRowStartsYY As Integer = 0
             Dim WhereRowEndsYY As Integer = 0
             Dim ParallelogramSlope1 As Integer = 0
-            Dim WhereRowEndsY As Integer = 800
-            Dim RightMostPoint As Integer = 0
-            Dim TotalX As Integer = 0
-            Dim WhereRowStartsX As Integer = 0
-            Dim WhereRowEndsX As Integer = 0
             loopvar = 55542
-            Dim WhereRowStartsY As Integer = 0
             Dim SavedLeftMostPoint As Integer = 0
-            Dim WhereRowEndsXX As Integer = 0
             TotalSoFar = 0
 
             'Detect the first erect character--the split that separates Name A from Name B.
@@ -1145,14 +1132,9 @@ LoopExit9:
             Dim WhereRowStartsYY2 As Integer = 0
             Dim WhereRowEndsYY2 As Integer = 0
             Dim ParallelogramSlope2 As Integer = 0
-            Dim WhereRowEndsY2 As Integer = 800
             Dim SegTwoEndRow As Integer = 0
             Dim SegTwoStartRow As Integer = 0
-            Dim SegTwoTopRow As Integer = 0
-            Dim SegTwoBottomRow As Integer = 0
             Dim SegTwoLeftMost As Integer = 0
-            Dim Brix As Integer = 0
-            Dim Sandwich As Integer = 0
             S3Start = Val(FeatureArray(15))
             TotalSoFar = 0
             For i = 1 To 64
@@ -1364,7 +1346,6 @@ FoundLastRowCol:
             FeatureArray(56) = VoidColumns.ToString
             S3Start = 0
             S3Column = 0
-            Dim BottomSpan As Integer = 0
             Seg1End = CInt(Int(Val(FeatureArray(14))))
             Dim BottomRowA As Integer = 0
             Dim BottomColA As Integer = 0
@@ -1445,7 +1426,6 @@ FoundBottom4:
             zz = zz & "Vertical Center Row = " & FeatureArray(47) & vbNewLine & "Average Height = " & FeatureArray(55) & vbNewLine & "FLHR = " & FeatureArray(35) & vbNewLine
             zz = zz & "First Top Protrusion = " & FeatureArray(53) & vbNewLine & "First Bottom Protrusion = " & FeatureArray(49) & vbNewLine & "Number Of Horizontal Voids = " & FeatureArray(56) & vbNewLine
             zz = zz & "S1 Inter Bottom = " & FeatureArray(24) & vbNewLine & "S2 Inter Bottom = " & FeatureArray(25) & vbNewLine & "S1 Character Class = " & FeatureArray(23) & vbNewLine & "S2 Character Class = " & FeatureArray(26) & vbNewLine
-            Dim SegmentSummary As String = mSignatureType & ",  Number of Segments = " & FeatureArray(39)
             loopvar = 5580
             ' Every FeatureArray write must come before this call, because ESDataX is read
             ' straight after it.
@@ -1487,19 +1467,15 @@ FoundBottom4:
                             Dim UserIDToPost As String = Right("        " & UserID, 8)
                             Dim MasterSegment As String = ""
                             Dim SampleSegment As String = ""
-                            Dim SegmentRatio As Single = 0
-                            Dim SegmentNote As String = ""
                             Dim SignerFlag As String = ""
                             Dim NumberOfSamples As Integer = 0
                             Dim DateDiffStr As String = ""
                             Dim RecordCode As String = "00000100"
-                            Dim SegmentScore As Single = 0
                             Dim AdjustedPercent As String = ""
                             Dim MasterOffset As Integer = 0
                             Dim SampleOffset As Integer = 0
                             Dim FeatureNumber As Integer = 0
                             Dim FeatureNumberStr As String = ""
-                            Dim SegmentWeight As Single = 0
                             Dim DiffRatioStr As String = ""
                             ' Val takes the leading number of RSTxt, or 0 if there is none.
                             ' Example: "0.25" gives "25".
@@ -1613,7 +1589,6 @@ FoundBottom4:
                                 loopvar = 562
                             Next iCounter
                             loopvar = 563
-                            Dim PostFilePath As String = StorageFile & "\PostFile.txt"
                             loopvar = 565
                         End If
                     End If

@@ -244,7 +244,7 @@ Partial Public Class IxsaTix
     Dim ExceptionForInk = False
 
     Dim FirstSegmentLengthValue As Boolean = False
-    Dim SecondtSegmentSlantValue As Boolean = False
+    Dim SecondSegmentSlantValue As Boolean = False
     Dim FirstSegmentSlantValue As Boolean = False
 
 

@@ -203,23 +203,23 @@ ErrorTrap:
         ' Comparison binds tighter than And, so this reads First And (Second = True). With Boolean
         ' flags the four slant branches are exclusive: both set costs 10 and a bad mark, one set
         ' costs 5, neither adds 3.
-        If FirstSegmentSlantValue And SecondtSegmentSlantValue = True Then
+        If FirstSegmentSlantValue And SecondSegmentSlantValue = True Then
             LastReturnCode = LastReturnCode - 10
             mScoreBadMarks = mScoreBadMarks + 1
         End If
 
-        If FirstSegmentSlantValue = True And SecondtSegmentSlantValue = False Then
+        If FirstSegmentSlantValue = True And SecondSegmentSlantValue = False Then
             LastReturnCode = LastReturnCode - 5
         End If
-        If FirstSegmentSlantValue = False And SecondtSegmentSlantValue = True Then
+        If FirstSegmentSlantValue = False And SecondSegmentSlantValue = True Then
             LastReturnCode = LastReturnCode - 5
         End If
-        If FirstSegmentSlantValue = False And SecondtSegmentSlantValue = False Then
+        If FirstSegmentSlantValue = False And SecondSegmentSlantValue = False Then
 
             LastReturnCode = LastReturnCode + 3
 
         End If
-        MsgBox("Line 18413 FirstSegmentSlantValue = " & FirstSegmentSlantValue.ToString & " SecondSegmentSlantValue = " & SecondtSegmentSlantValue.ToString)
+        MsgBox("Line 18413 FirstSegmentSlantValue = " & FirstSegmentSlantValue.ToString & " SecondSegmentSlantValue = " & SecondSegmentSlantValue.ToString)
         ' Both length flags cost 10 but add no bad mark.
         If FirstSegmentLengthValue = True And SecSegmentLengthValue = True Then
             If SecSegmentLengthValue = True Then
@@ -250,9 +250,9 @@ ErrorTrap:
                 mScoreBadMarks = mScoreBadMarks + 1
             End If
             '5/23/2018 new code
-            Dim DotDiffernce As Single
-            DotDiffernce = Math.Abs((M44 - S44) / M44)
-            MsgBox("Line 18473 difference In # black dots % =" & DotDiffernce.ToString)
+            Dim DotDifference As Single
+            DotDifference = Math.Abs((M44 - S44) / M44)
+            MsgBox("Line 18473 difference In # black dots % =" & DotDifference.ToString)
 
             '5/23/2018 end new code
             'DOTS S1 Vs S2
@@ -295,10 +295,10 @@ ErrorTrap:
                 If Math.Abs((M17 - S17) / M17) < 0.25 And Math.Abs((M18 - S18) / M18) > 0.25 Then
                     LastReturnCode = LastReturnCode - 5
                 End If
-                Dim SCOMOFFEST As Single
+                Dim SCOMOffset As Single
 
-                SCOMOFFEST = Math.Abs((M17 - S17) / M17)
-                MsgBox("Line Center Of Mass S1 Or S2 > .25 = " & SCOMOFFEST.ToString)
+                SCOMOffset = Math.Abs((M17 - S17) / M17)
+                MsgBox("Line Center Of Mass S1 Or S2 > .25 = " & SCOMOffset.ToString)
 
 
             End If
@@ -345,7 +345,7 @@ ErrorTrap:
             If FirstSegmentSlantValue Then
                 GoTo SKIP1
             End If
-            If SecondtSegmentSlantValue Then
+            If SecondSegmentSlantValue Then
                 GoTo SKIP1
             End If
             'Must Also verify tops Just to Be sure 

@@ -64,17 +64,17 @@ Partial Public Class IxsaTix
             LineNumber = 8
             Dim ImageRatio As Integer = CInt(OldImageWidth / OldImageHeight)   ' New format, width stretched (X of signature / Y of signature.
             LineNumber = 9
-            Dim TimerABitmap As New Bitmap(oImage)              ' Used for orange line removal code
+            Dim SignatureBitmap As New Bitmap(oImage)              ' Used for orange line removal code
             LineNumber = 100
-            oGraphic.DrawImage(TimerABitmap, 0, 0, pBmp.Width + 1, pBmp.Height + 1)   ' Put image into temp bitmap
+            oGraphic.DrawImage(SignatureBitmap, 0, 0, pBmp.Width + 1, pBmp.Height + 1)   ' Put image into temp bitmap
             oGraphic.Dispose()
             oBmp.Dispose()
-            TimerABitmap.Dispose()
-            TimerABitmap = pBmp
+            SignatureBitmap.Dispose()
+            SignatureBitmap = pBmp
             LineNumber = 300
             Dim PixelY, PixelX As Integer
-            Dim ImageWidth As Integer = TimerABitmap.Width          ' Get width of current signature
-            Dim ImageHeight As Integer = TimerABitmap.Height        ' Get height of current signature
+            Dim ImageWidth As Integer = SignatureBitmap.Width          ' Get width of current signature
+            Dim ImageHeight As Integer = SignatureBitmap.Height        ' Get height of current signature
             Dim tagcolor As Color
             LineNumber = 1000
             For YY = 1 To 64                                ' Set misc array to zero.  This array will be used 
@@ -104,7 +104,7 @@ Partial Public Class IxsaTix
             For PixelY = 0 To ImageHeight - 1               ' Find a splash of light orange to turn off blue boundries of signature
                 For PixelX = 0 To ImageWidth - 1
                     LineNumber = 400
-                    tagcolor = TimerABitmap.GetPixel(PixelX, PixelY)
+                    tagcolor = SignatureBitmap.GetPixel(PixelX, PixelY)
                     TotalDots = TotalDots + 1
                     tagr = Abs(tagcolor.R - 255)
                     tagg = Abs(tagcolor.G - 255)

@@ -3,8 +3,7 @@ Imports System.IO
 Partial Public Class IxsaTix
 
     Private Function DeriveLargeMaster22(ByVal SmallMaster As String) As String
-        Dim g As String = SmallMaster
-        Dim FourB As String = "00000000"
+        Dim FieldBlock As String = "00000000"
         Dim SNum0 As String = "0000"
         Dim SL0 As Integer = 0
         Dim SNum1 As String = "0000"
@@ -13,18 +12,18 @@ Partial Public Class IxsaTix
         Dim SL2 As Integer = 0
         Dim SNum3 As String = "0000"
         Dim SL3 As Integer = 0
-        Dim G2 As String = ""
+        Dim LargeMaster As String = ""
 
         GetValuesForFinalResults()
 
-        G2 = "000000000000000000000000" 'reset this to 00s each time
+        LargeMaster = "000000000000000000000000" 'reset this to 00s each time
         For i As Integer = 0 To 56 'loops through each of the 57 elements (0 - 56)
             If i = 0 Then
-                FourB = Mid(g, 1, 8)
+                FieldBlock = Mid(SmallMaster, 1, 8)
             Else
-                ' Mid gives a short or empty block once g runs out, so inputs under 456 characters
-                ' yield blocks under 8.
-                FourB = Mid(g, (i * 8) + 1, 8)
+                ' Mid gives a short or empty block once SmallMaster runs out, so inputs under 456
+                ' characters yield blocks under 8.
+                FieldBlock = Mid(SmallMaster, (i * 8) + 1, 8)
             End If
 
             ' Row i+1 is read, so FinalResults needs rows 1 to 57 and columns 0 to 3; row 0 is
@@ -43,9 +42,9 @@ Partial Public Class IxsaTix
             SNum3 = Right("0000" & SL3.ToString, 4)
 
             ' Each pass adds 24 characters, so a full result is 24 + 57*24 = 1392.
-            G2 = G2 & FourB & SNum0 & SNum1 & SNum2 & SNum3
+            LargeMaster = LargeMaster & FieldBlock & SNum0 & SNum1 & SNum2 & SNum3
         Next
-        Return G2
+        Return LargeMaster
     End Function
 
     Private Function ConvertFileToBase64(ByVal fileName As String) As String

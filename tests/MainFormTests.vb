@@ -1,6 +1,6 @@
 ''' <summary>
-''' frmMain's jobs, behind the licence gate: the form is created directly, in a new working folder
-''' that holds its database.
+''' What frmMain does for a user, behind the licence gate: the form is created directly, in a new
+''' working folder that holds its database.
 ''' </summary>
 Public Class MainFormTests
     Implements IDisposable

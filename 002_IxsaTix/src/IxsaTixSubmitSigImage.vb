@@ -1563,11 +1563,11 @@ FoundBottom4:
                                     ' gives 25, stored as "00000022".
                                     If Math.Abs(Val(MasterSegment) - Val(SampleSegment)) / Val(MasterSegment) * 100 <= Val(ThresholdStr) Then
                                         AdjustedPercent = Right("00000000" & DiffPercent.ToString, 8)
-                                        If CDbl(AdjustedPercent) > 80 Then AdjustedPercent = CStr(80)
+                                        If CDbl(AdjustedPercent) > 80 Then AdjustedPercent = "80"
                                     Else
                                         If DiffPercent > 3 Then
                                             AdjustedPercent = Right("00000000" & (DiffPercent - 3).ToString, 8)
-                                            If CDbl(AdjustedPercent) > 80 Then AdjustedPercent = CStr(80)
+                                            If CDbl(AdjustedPercent) > 80 Then AdjustedPercent = "80"
                                         Else
                                             AdjustedPercent = CStr(0)
                                         End If

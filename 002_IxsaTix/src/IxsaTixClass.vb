@@ -495,8 +495,8 @@ ErrorTrap:
 
     Private Sub ResetVariables()
         'reset Variables
-        ' Only the field assignments outlast this call. The M and S values, GlobalReturnCode, the
-        ' slant, length and character flags, and ExceptionForInk are not reset.
+        ' The M and S values, GlobalReturnCode, the slant, length and character flags, and
+        ' ExceptionForInk are not reset.
         FeatureCheckDone = False
 
         mPercentMatchUp = 0

@@ -54,7 +54,6 @@ Partial Public Class IxsaTix
         Dim CharacterWidth As Integer
         Dim CharacterHeight As Integer
         Dim BitCount As Integer
-        Dim BitMatrixThreshold As Integer
         Dim StepCode As Integer
         Dim StartCol As Integer
         Dim EndCol As Integer
@@ -124,7 +123,6 @@ Partial Public Class IxsaTix
             ' instead.
             CharacterHeight = CInt(Val(FeatureArray(22)))
             BitCount = 0
-            BitMatrixThreshold = 0
             StepCode = 0
             StartCol = 0
             EndCol = 0
@@ -138,7 +136,6 @@ Partial Public Class IxsaTix
             BitCount = 0
             StepCode = 2
             StepCode = 21
-            BitMatrixThreshold = 0
             StepCode = 3
             Height = CharacterHeight
             ' Zone span is three quarters of the height, capped at the column span. Example:
